@@ -380,6 +380,74 @@ Public Class FrmEinstReorgBPTabellen
 
         End Try
     End Sub
+    ''' <summary>
+    ''' Wandelt für jeden Artikel den HTML-Text des Quellfelds mit pandoc in RTF und schreibt ihn in
+    ''' das Zielfeld. Leere Quellfelder werden übersprungen; die umgewandelten Artikelnummern stehen
+    ''' in TxtRTFArtNr.
+    ''' </summary>
+    Private Sub CmdStartHTML2RTF_Click(sender As Object, e As EventArgs)
+        Dim Quellfeld As String = StringNOTDBNull(ComboHtml2RtfQuellfeld.SelectedItem, "-----")
+        Dim Zielfeld As String = StringNOTDBNull(ComboHtml2RtfZielfeld.SelectedItem, "-----")
+        Dim Html As String
+        Dim Rtf As String
+        Dim i As Integer = 0
+
+        If Quellfeld = "-----" Or Zielfeld = "-----" Or Quellfeld = Zielfeld Then
+            MessageBox.Show("Bitte ein Quellfeld und ein anderes Zielfeld auswählen.")
+            Exit Sub
+        End If
+        If Not System.IO.File.Exists("C:\temp\pandoc.exe") Then
+            MessageBox.Show("Die Datei 'c:\temp\pandoc.exe' wurde nicht gefunden.")
+            Exit Sub
+        End If
+        mdlAllgemein.Protokoll.WriteEntry("HTML in RTF: Quellfeld " + Quellfeld + ", Zielfeld " + Zielfeld, 999)
+        If BPArtikel.IsRanged Then BPArtikel.CancelRange()
+        BPArtikel.Indices.Item("Nr").Select()
+        BPArtikel.First()
+        ProgressBar1.Minimum = 0
+        ProgressBar1.Maximum = BPArtikel.RecordCount + 1
+        ProgressBar1.Visible = True
+        LblFortschritt.Visible = True
+        TxtRTFArtNr.Text = ""
+        TxtRTFArtNr.Visible = True
+        Cursor.Current = Cursors.WaitCursor
+        While Not BPArtikel.Eof
+            i = i + 1
+            Html = mdlAllgemein.StringNOTDBNull(BPArtikel.Fields(Quellfeld).Text, "")
+            If Html.Trim <> "" Then
+                ' pandoc liest das HTML von der Standardeingabe und gibt ein vollständiges RTF-Dokument aus.
+                Dim Pandoc As New ProcessStartInfo("C:\temp\pandoc.exe", "-f html -t rtf -s")
+                Pandoc.UseShellExecute = False
+                Pandoc.CreateNoWindow = True
+                Pandoc.RedirectStandardInput = True
+                Pandoc.RedirectStandardOutput = True
+                Pandoc.StandardOutputEncoding = System.Text.Encoding.UTF8
+                Using P As Process = Process.Start(Pandoc)
+                    Using Eingabe As New System.IO.StreamWriter(P.StandardInput.BaseStream, New System.Text.UTF8Encoding(False))
+                        Eingabe.Write(Html)
+                    End Using
+                    Rtf = P.StandardOutput.ReadToEnd
+                    P.WaitForExit()
+                    If P.ExitCode <> 0 Then Rtf = ""
+                End Using
+                If Rtf = "" Then
+                    mdlAllgemein.Protokoll.WriteErrorEntry("HTML in RTF: pandoc konnte den Artikel " + BPArtikel.Fields("ArtNr").Text + " nicht umwandeln.")
+                ElseIf BPArtikel_Edit() = "" Then
+                    BPArtikel.Fields(Zielfeld).Text = Rtf
+                    BPArtikel.Post()
+                    TxtRTFArtNr.AppendText(BPArtikel.Fields("ArtNr").Text + vbCrLf)
+                End If
+            End If
+            LblFortschritt.Text = i.ToString + "/" + BPArtikel.RecordCount.ToString + " Artikel"
+            ProgressBar1.Value = i
+            LblFortschritt.Refresh()
+            ProgressBar1.Refresh()
+            BPArtikel.Next()
+        End While
+        Cursor.Current = Cursors.Default
+        ProgressBar1.Visible = False
+        MessageBox.Show(i.ToString + " Artikel wurden geprüft.")
+    End Sub
     Private Sub LinkLabelPandoc_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabelPandoc.LinkClicked
         ' Opens the link target with the system's default handler.
         Process.Start(e.Link.LinkData.ToString())

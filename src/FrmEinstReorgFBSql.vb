@@ -31,7 +31,7 @@ Public Class FrmEinstReorgFBSql
         proc.WindowStyle = ProcessWindowStyle.Normal
 
 
-        System.Diagnostics.Process.Start(proc)
+        Standardprogramm_Starten(proc.FileName)
     End Sub
 
     Private Sub FrmEinstReorgFBSql_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing

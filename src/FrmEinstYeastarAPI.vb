@@ -57,7 +57,7 @@ Public Class FrmEinstYeastarAPI
 
         Try
             'Read the Adress in the standard browser
-            System.Diagnostics.Process.Start(TxtYeastaradresse.Text & ":" & TxtYeastarPort.Text)
+            Standardprogramm_Starten(TxtYeastaradresse.Text & ":" & TxtYeastarPort.Text)
 
         Catch ex As Exception
             Meldung = "Fehler beim Versuch die Yeastar Adresse im Standard-Browser zu öffnen."
@@ -163,7 +163,7 @@ Public Class FrmEinstYeastarAPI
             ' here are ignored.
             psi.FileName = IO.Path.GetDirectoryName(TxtCDRStatistikZieldateiname.Text)
             psi.WindowStyle = ProcessWindowStyle.Normal
-            System.Diagnostics.Process.Start(psi)
+            Standardprogramm_Starten(psi.FileName)
         Catch ex As Exception
 
         End Try

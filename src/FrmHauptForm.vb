@@ -441,7 +441,7 @@ Public Class FrmHauptForm
             ' ignored.
             Docpath.FileName = CommonAppDataFolder & "\Lizenz"
             Docpath.WindowStyle = ProcessWindowStyle.Normal
-            Process.Start(Docpath)
+            Standardprogramm_Starten(Docpath.FileName)
         Catch ex As Exception
 
         End Try

@@ -176,6 +176,8 @@ Public Class FrmEinstSync
         Layout &= "Text:USEDIDENTIFIERS@@@Width:0@@@BandVerticalIndex:0@@@BandHorizontalIndex:0@@@Expanded:True@@@IsSorted:False@@@LastSortState:Descending@@@BandName:@@@Visible:False" & vbCrLf
         Layout &= "Text:POSSIBLEVALUES@@@Width:0@@@BandVerticalIndex:0@@@BandHorizontalIndex:0@@@Expanded:True@@@IsSorted:False@@@LastSortState:Descending@@@BandName:@@@Visible:False" & vbCrLf
 
+        ' A layout stored on closing replaces the default.
+        If StringNOTDBNull(Layout_Name, "").Trim <> "" Then Layout = Layout_Name
         LightGrid_LoadColumnLayoutOrder(DGVFelder, Layout)
 
         Formular_CheckGesperrt()
@@ -495,7 +497,8 @@ Fehler:
                     sVS = BPAnsprechpartner.Fields("ID").Value.ToString & " - " & sAdr & ":" & StringNOTDBNull(BPAnsprechpartner.Fields("VNA").Text, "") & " " & StringNOTDBNull(BPAnsprechpartner.Fields("NNa").Text, "")
                     If sVS <> "" Then
                         ' Each assignment restarts the 1-second timer, so only the last contact of
-                        ' the address ends up loaded.
+                        ' the address ends up loaded; all of them are listed in the combo.
+                        ComboVorschauDemoNr.Items.Add(sVS)
                         ComboVorschauDemoNr.Text = sVS
                     End If
 

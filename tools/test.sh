@@ -1,0 +1,17 @@
+#!/usr/bin/env bash
+# Baut alles und führt alle Tests unter Mono und Xvfb aus; letzte Zeile: "N passed, N failed".
+set -e
+source "$(dirname "$0")/umgebung.sh"
+cd "$ROOT/tests"
+rm -f TestResult.xml
+set +e
+xvfb-run -a -s "-screen 0 1280x1024x24" mono ~/.nuget/packages/nunit.consolerunner/3.16.3/tools/nunit3-console.exe \
+  bin/Debug/net48/YeastarBP.Tests.dll --noheader --labels=Before --result=TestResult.xml "$@"
+rc=$?
+set -e
+python3 - <<'PY'
+import xml.etree.ElementTree as E
+r=E.parse('TestResult.xml').getroot()
+print(f"{r.get('passed')} passed, {r.get('failed')} failed")
+PY
+exit $rc
