@@ -527,6 +527,8 @@ Fehler:
         End If
 
         Cursor.Current = Cursors.WaitCursor
+        ' The loop below loads every row without saving, so a pending edit is stored first.
+        FeldzuweisungSpeichern()
         LupenFeldercheck = True
 
         Dim Zeile As Integer

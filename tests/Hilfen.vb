@@ -4,6 +4,21 @@ Imports System.Threading
 <Assembly: Apartment(ApartmentState.STA)>
 
 ''' <summary>
+''' Vor allen Tests: eine eigene, neue Datenbank (Mono liest die .config des Testprojekts nicht
+''' für My.Settings, daher wird der Wert hier im Speicher gesetzt).
+''' </summary>
+<SetUpFixture>
+Public Class Testumgebung
+    Public Const Testdatenbank As String = "/tmp/YeastarBP-Tests.fdb"
+
+    <OneTimeSetUp>
+    Public Sub Vorbereiten()
+        File.Delete(Testdatenbank)
+        Global.YeastarBP.My.MySettings.Default("FBDatenbank") = Testdatenbank
+    End Sub
+End Class
+
+''' <summary>
 ''' Gemeinsame Hilfen der Tests: der Programmstart wie im echten Lauf (Splash, Login,
 ''' Hauptfenster) und das Beantworten der Meldungsfenster, die das Programm zeigt.
 ''' </summary>

@@ -6,7 +6,7 @@ cd "$ROOT/tests"
 rm -f TestResult.xml
 set +e
 xvfb-run -a -s "-screen 0 1280x1024x24" mono ~/.nuget/packages/nunit.consolerunner/3.16.3/tools/nunit3-console.exe \
-  bin/Debug/net48/YeastarBP.Tests.dll --noheader --labels=Before --result=TestResult.xml "$@"
+  bin/Debug/net48/YeastarBP.Tests.dll --inprocess --noheader --labels=Before --result=TestResult.xml "$@"
 rc=$?
 set -e
 python3 - <<'PY'
