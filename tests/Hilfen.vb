@@ -9,12 +9,23 @@ Imports System.Threading
 ''' </summary>
 <SetUpFixture>
 Public Class Testumgebung
-    Public Const Testdatenbank As String = "/tmp/YeastarBP-Tests.fdb"
+    Public Shared ReadOnly Testdatenbank As String = If(Environment.GetEnvironmentVariable("YEASTARBP_TESTDB"), "/tmp/YeastarBP-Tests.fdb")
 
     <OneTimeSetUp>
     Public Sub Vorbereiten()
         File.Delete(Testdatenbank)
         Global.YeastarBP.My.MySettings.Default("FBDatenbank") = Testdatenbank
+        ' Was das Programm im Browser, Dateimanager oder PDF-Programm öffnet, schreibt der
+        ' xdg-open-Stand-in in diese Datei.
+        Environment.SetEnvironmentVariable("PATH", Path.Combine(Wurzel, "tools", "bin") & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Environment.SetEnvironmentVariable("XDG_OPEN_LOG", XdgOpenLog)
+    End Sub
+
+    <OneTimeTearDown>
+    Public Sub Aufraeumen()
+        For Each P As Process In StandIns
+            If Not P.HasExited Then P.Kill()
+        Next
     End Sub
 End Class
 
@@ -76,6 +87,44 @@ Friend Module Hilfen
     ''' Startet das Programm wie My.Application: Splash, nach dessen Timer der Login, der die
     ''' Datenbank öffnet; "Anmelden" öffnet das Hauptfenster. Nur einmal je Testlauf.
     ''' </summary>
+    Public ReadOnly Property Wurzel As String
+        Get
+            Return Path.GetFullPath(Path.Combine(TestContext.CurrentContext.TestDirectory, "..", "..", "..", ".."))
+        End Get
+    End Property
+
+    Public ReadOnly XdgOpenLog As String = Path.Combine(Path.GetTempPath(), "YeastarBP-Tests-xdg-open-" & Process.GetCurrentProcess.Id & ".log")
+    Public ReadOnly StandIns As New List(Of Process)
+
+    ''' <summary>
+    ''' Startet den Stand-in der Telefonanlage (API-Benutzer "api", Kennwort "api123") auf einem
+    ''' freien Port und trägt Adresse, Port, Benutzer und Kennwort in APPPARAMETER ein.
+    ''' </summary>
+    Public Function Telefonanlage_starten(Optional Kontaktgrenze As Integer = 1000) As Integer
+        Dim Suche As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        Suche.Start()
+        Dim Port As Integer = CType(Suche.LocalEndpoint, Net.IPEndPoint).Port
+        Suche.Stop()
+        Dim Programm As String = Path.Combine(Wurzel, "stubs", "YeastarStandIn", "bin", "Debug", "net48", "YeastarStandIn.exe")
+        Dim P As Process = Process.Start(New ProcessStartInfo("mono", """" & Programm & """ " & Port & " api api123 " & Kontaktgrenze) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        StandIns.Add(P)
+        Assert.IsTrue(P.StandardOutput.ReadLine().StartsWith("bereit"), "Der Stand-in der Telefonanlage startet nicht.")
+        FBSetProgrammParameter("Yeastaradresse", FBProgramParameterType.STRING, "https://127.0.0.1", "APPPARAMETER", Nothing)
+        FBSetProgrammParameter("YeastarPort", FBProgramParameterType.STRING, Port.ToString, "APPPARAMETER", Nothing)
+        FBSetProgrammParameter("APIUsername", FBProgramParameterType.STRING, "api", "APPPARAMETER", Nothing)
+        FBSetProgrammParameter("APIPassword", FBProgramParameterType.PASSWORD, "api123", "APPPARAMETER", Nothing)
+        FBHashProgrammParameter.Clear()
+        YeastarToken = ""
+        Return Port
+    End Function
+
+    ''' <summary>
+    ''' Was der xdg-open-Stand-in seit dem Start der Tests öffnen sollte.
+    ''' </summary>
+    Public Function Geoeffnet() As String
+        Return If(File.Exists(XdgOpenLog), File.ReadAllText(XdgOpenLog), "")
+    End Function
+
     Public Sub Programm_starten()
         If Formulare.FrmHauptForm.Visible Then Exit Sub
         Assert.IsFalse(Formulare.FrmSplashScreen.Visible, "Ein früherer Start ist nicht durchgelaufen.")
