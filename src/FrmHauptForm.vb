@@ -45,6 +45,8 @@ Public Class FrmHauptForm
             Me.WindowState = FormWindowState.Maximized
         Else
             'Größe festlegen / Fenster bereinigen
+            ' The stored place applies, not the designer's CenterScreen (Mono centres after Load).
+            Me.StartPosition = FormStartPosition.Manual
             If Me.Height < 200 Then
                 Me.Height = 200
             End If

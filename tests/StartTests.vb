@@ -1,3 +1,5 @@
+Imports System.Threading
+
 ''' <summary>
 ''' Job 1 und 4: Start über Splash und Login ins Hauptfenster, Datenbank-Update, Statusleiste,
 ''' AutoLogon-Schalter, Lizenzsperre des Abgleichs.
@@ -19,6 +21,56 @@ Public Class StartTests
         Assert.IsTrue(FBExistsField("N_KONTAKTE", "SORT", Nothing, True))
         Assert.IsTrue(Warten(Function() Haupt.ToolStripStatusLabelUhrzeit.Text = Format(Now, "HH:mm")), "Die Uhr läuft nicht.")
     End Sub
+
+    ''' <summary>
+    ''' Das echte Programm (eigener Prozess, dieselbe Testdatenbank): Fenster verschieben und in
+    ''' der Größe ändern, "Beenden" wählen; der nächste Start stellt Größe und Ort wieder her.
+    ''' </summary>
+    <Test>
+    Public Sub Beenden_speichert_Fenstergroesse_und_naechster_Start_stellt_sie_her()
+        Programm_starten()
+        Dim Ordner As String = Path.Combine(Path.GetTempPath(), "YeastarBP-Fenstertest")
+        My.Computer.FileSystem.CopyDirectory(Path.Combine(Wurzel, "src", "bin", "Debug", "net48"), Ordner, True)
+        Dim Konfiguration As String = Path.Combine(Ordner, "YeastarBP.exe.config")
+        File.WriteAllText(Konfiguration, File.ReadAllText(Konfiguration).Replace("/var/lib/firebird/3.0/data/YeastarBP.fdb", Testumgebung.Testdatenbank))
+        Dim AutoLogon As Boolean = CBool(FBGetProgrammParameter("AUTOLOGON", FBProgramParameterType.BOOLEAN, "APPPARAMETER", Nothing))
+        FBSetProgrammParameter("AUTOLOGON", FBProgramParameterType.BOOLEAN, True, "APPPARAMETER", Nothing)
+        ' Das eigene Hauptfenster des Testlaufs trägt denselben Titel; es wird solange versteckt.
+        Formulare.FrmHauptForm.Visible = False
+        Try
+            Dim Fenster As String = Programm_im_eigenen_Prozess(Ordner)
+            Xdotool("windowsize " & Fenster & " 800 500")
+            Xdotool("windowmove " & Fenster & " 60 50")
+            Thread.Sleep(1000)
+            Xdotool("mousemove --window " & Fenster & " 20 14 click 1") ' Menü "Beenden"
+            Assert.IsTrue(Warten(Function() Xdotool("search --onlyvisible --name ""^Yeastar b.+ro\+$""") = "", 30), "Beenden schließt das Programm nicht.")
+            Fenster = Programm_im_eigenen_Prozess(Ordner)
+            StringAssert.Contains("Position: 60,50", Xdotool("getwindowgeometry " & Fenster))
+            StringAssert.Contains("Geometry: 800x500", Xdotool("getwindowgeometry " & Fenster))
+            Xdotool("mousemove --window " & Fenster & " 20 14 click 1")
+        Finally
+            Formulare.FrmHauptForm.Visible = True
+            FBSetProgrammParameter("AUTOLOGON", FBProgramParameterType.BOOLEAN, AutoLogon, "APPPARAMETER", Nothing)
+        End Try
+    End Sub
+
+    Private Function Programm_im_eigenen_Prozess(Ordner As String) As String
+        Process.Start(New ProcessStartInfo("mono", "YeastarBP.exe") With {.WorkingDirectory = Ordner, .UseShellExecute = False})
+        Dim Fenster As String = ""
+        Assert.IsTrue(Warten(Function()
+                                 Fenster = Xdotool("search --onlyvisible --name ""^Yeastar b.+ro\+$""")
+                                 Return Fenster <> ""
+                             End Function, 60), "Das Hauptfenster des Programms erscheint nicht.")
+        Thread.Sleep(1500)
+        Return Fenster.Split(ChrW(10))(0)
+    End Function
+
+    Private Function Xdotool(Argumente As String) As String
+        Dim P As Process = Process.Start(New ProcessStartInfo("xdotool", Argumente) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+        Dim Ausgabe As String = P.StandardOutput.ReadToEnd
+        P.WaitForExit()
+        Return Ausgabe.Trim
+    End Function
 
     <Test>
     Public Sub AutoLogon_schaltet_und_bleibt_gespeichert()
