@@ -222,13 +222,17 @@ Module MdlAllgemein
         FEHLER
     End Enum
 
-    Public Class BGWProgress
+    ''' <summary>
+    ''' Eine Struktur: ReportProgress erhält bei jedem Aufruf eine eigene Kopie, auch wenn der
+    ''' Hintergrundprozess denselben Bericht gleich weiter beschreibt.
+    ''' </summary>
+    Public Structure BGWProgress
         Public Art As BGWProgressArt
         Public Counter As Integer
         Public Rekordanzahl As Integer
-        Public Labeltext As String = ""
-        Public Meldung As String = ""
-    End Class
+        Public Labeltext As String
+        Public Meldung As String
+    End Structure
 
     ''' <summary>
     ''' Erzeugt ein Formular dieses Programms aus seinem Klassennamen (genaue Schreibweise).

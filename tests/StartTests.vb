@@ -28,8 +28,44 @@ Public Class StartTests
     ''' </summary>
     <Test>
     Public Sub Beenden_speichert_Fenstergroesse_und_naechster_Start_stellt_sie_her()
+        Im_eigenen_Prozess(
+            Sub(Ordner)
+                Dim Fenster As String = Programm_im_eigenen_Prozess(Ordner, "").Value
+                Xdotool("windowsize " & Fenster & " 800 500")
+                Xdotool("windowmove " & Fenster & " 60 50")
+                Thread.Sleep(1000)
+                Xdotool("mousemove --window " & Fenster & " 20 14 click 1") ' Menü "Beenden"
+                Assert.IsTrue(Warten(Function() Xdotool("search --onlyvisible --name ""^Yeastar b.+ro\+$""") = "", 30), "Beenden schließt das Programm nicht.")
+                Fenster = Programm_im_eigenen_Prozess(Ordner, "").Value
+                StringAssert.Contains("Position: 60,50", Xdotool("getwindowgeometry " & Fenster))
+                StringAssert.Contains("Geometry: 800x500", Xdotool("getwindowgeometry " & Fenster))
+                Xdotool("mousemove --window " & Fenster & " 20 14 click 1")
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Mit /auto startet das Hauptfenster den Abgleich, der ohne Lizenz an der Sperre endet: kein
+    ''' Einlesen, kein Programmende.
+    ''' </summary>
+    <Test>
+    Public Sub Start_mit_auto_ohne_Lizenz_gleicht_nicht_ab()
+        Im_eigenen_Prozess(
+            Sub(Ordner)
+                Dim Vorher As Object = FBGetProgrammParameter("BPLTZDATUM", FBProgramParameterType.STRING, "APPPARAMETER", Nothing)
+                Dim Lauf = Programm_im_eigenen_Prozess(Ordner, "/auto")
+                Thread.Sleep(5000)
+                Assert.IsFalse(Lauf.Key.HasExited, "Das Programm hat sich beendet.")
+                Assert.AreEqual(Vorher, FBGetProgrammParameter("BPLTZDATUM", FBProgramParameterType.STRING, "APPPARAMETER", Nothing))
+                Lauf.Key.Kill()
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Das echte Programm in einem eigenen Prozess auf derselben Testdatenbank, mit AutoLogon.
+    ''' </summary>
+    Private Sub Im_eigenen_Prozess(Ablauf As Action(Of String))
         Programm_starten()
-        Dim Ordner As String = Path.Combine(Path.GetTempPath(), "YeastarBP-Fenstertest")
+        Dim Ordner As String = Path.Combine(Path.GetTempPath(), "YeastarBP-Prozesstest")
         My.Computer.FileSystem.CopyDirectory(Path.Combine(Wurzel, "src", "bin", "Debug", "net48"), Ordner, True)
         Dim Konfiguration As String = Path.Combine(Ordner, "YeastarBP.exe.config")
         File.WriteAllText(Konfiguration, File.ReadAllText(Konfiguration).Replace("/var/lib/firebird/3.0/data/YeastarBP.fdb", Testumgebung.Testdatenbank))
@@ -38,31 +74,22 @@ Public Class StartTests
         ' Das eigene Hauptfenster des Testlaufs trägt denselben Titel; es wird solange versteckt.
         Formulare.FrmHauptForm.Visible = False
         Try
-            Dim Fenster As String = Programm_im_eigenen_Prozess(Ordner)
-            Xdotool("windowsize " & Fenster & " 800 500")
-            Xdotool("windowmove " & Fenster & " 60 50")
-            Thread.Sleep(1000)
-            Xdotool("mousemove --window " & Fenster & " 20 14 click 1") ' Menü "Beenden"
-            Assert.IsTrue(Warten(Function() Xdotool("search --onlyvisible --name ""^Yeastar b.+ro\+$""") = "", 30), "Beenden schließt das Programm nicht.")
-            Fenster = Programm_im_eigenen_Prozess(Ordner)
-            StringAssert.Contains("Position: 60,50", Xdotool("getwindowgeometry " & Fenster))
-            StringAssert.Contains("Geometry: 800x500", Xdotool("getwindowgeometry " & Fenster))
-            Xdotool("mousemove --window " & Fenster & " 20 14 click 1")
+            Ablauf(Ordner)
         Finally
             Formulare.FrmHauptForm.Visible = True
             FBSetProgrammParameter("AUTOLOGON", FBProgramParameterType.BOOLEAN, AutoLogon, "APPPARAMETER", Nothing)
         End Try
     End Sub
 
-    Private Function Programm_im_eigenen_Prozess(Ordner As String) As String
-        Process.Start(New ProcessStartInfo("mono", "YeastarBP.exe") With {.WorkingDirectory = Ordner, .UseShellExecute = False})
+    Private Function Programm_im_eigenen_Prozess(Ordner As String, Argumente As String) As KeyValuePair(Of Process, String)
+        Dim P As Process = Process.Start(New ProcessStartInfo("mono", "YeastarBP.exe " & Argumente) With {.WorkingDirectory = Ordner, .UseShellExecute = False})
         Dim Fenster As String = ""
         Assert.IsTrue(Warten(Function()
                                  Fenster = Xdotool("search --onlyvisible --name ""^Yeastar b.+ro\+$""")
                                  Return Fenster <> ""
                              End Function, 60), "Das Hauptfenster des Programms erscheint nicht.")
         Thread.Sleep(1500)
-        Return Fenster.Split(ChrW(10))(0)
+        Return New KeyValuePair(Of Process, String)(P, Fenster.Split(ChrW(10))(0))
     End Function
 
     Private Function Xdotool(Argumente As String) As String

@@ -17,8 +17,8 @@ pgrep -x smtp-sink >/dev/null || { /usr/sbin/smtp-sink -u nobody -d "$LAUF/mail/
 # Browser, Dateimanager und PDF-Anzeige: der xdg-open-Stand-in schreibt nach $XDG_OPEN_LOG
 export PATH="$ROOT/tools/bin:$PATH" XDG_OPEN_LOG="$LAUF/xdg-open.log"
 cd "$ROOT/src/$B"
-# "Html zu RTF" sucht C:\temp\pandoc.exe: unter Mono eine Datei genau dieses Namens im Arbeitsordner
-ln -sf /usr/bin/pandoc 'C:\temp\pandoc.exe'
+# "Html zu RTF" sucht C:\temp\pandoc.exe: unter Mono eine Datei genau dieses Namens im Arbeitsordner, Process.Start dazu C:/temp/pandoc.exe
+ln -sf /usr/bin/pandoc 'C:\temp\pandoc.exe' && mkdir -p C:/temp && ln -sf /usr/bin/pandoc C:/temp/pandoc.exe
 sleep 2
 if [ -n "$DISPLAY" ]; then exec mono YeastarBP.exe "$@"; fi
 exec xvfb-run -a -s "-screen 0 1280x1024x24" mono YeastarBP.exe "$@"
