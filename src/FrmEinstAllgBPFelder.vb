@@ -20,6 +20,8 @@ Public Class FrmEinstAllgBPFelder
             Next
         End If
         DGVBPFelder.DataSource = Felder
+        DGVBPFelder.Columns(0).Width = 250
+        DGVBPFelder.Columns(1).Width = 250
         DGVBPFelder.HeaderText = "büro+ Felder für die Feldzuweisungen: " & Felder.Rows.Count.ToString
     End Sub
 

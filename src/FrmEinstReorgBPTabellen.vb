@@ -172,8 +172,9 @@ Public Class FrmEinstReorgBPTabellen
             TxtWert.Text = "<KEINE DATEN GEFUNDEN>"
             TxtWert.Enabled = False
         End If
-        'den ersten DGV-Datensatz vorauswählen
+        'den ersten DGV-Datensatz vorauswählen (und anzeigen: Monos Grid meldet die erste Zeile schon ohne Werte)
         DGVBPFelder.CurrentCell = DGVBPFelder.Rows(0).Cells(0)
+        DGVBPFelder_CurrentCellChanged(Nothing, Nothing)
 
     End Sub
 
@@ -365,10 +366,10 @@ Public Class FrmEinstReorgBPTabellen
     Private Sub DGVBPFelder_CurrentCellChanged(sender As Object, e As EventArgs) Handles DGVBPFelder.CurrentCellChanged
         Dim BPFeldname As String
 
-        ' With FullRowSelect, SelectedRows is empty while the grid is being cleared or refilled,
-        ' and the handler does nothing then.
-        If DGVBPFelder.SelectedRows.Count = 0 Then Exit Sub
-        BPFeldname = CStr(DGVBPFelder.SelectedRows(0).Cells(0).Value)
+        ' CurrentRow, not SelectedRows: Mono raises this event before it moves the row selection.
+        ' While the grid is cleared there is no current row, and the handler does nothing then.
+        If DGVBPFelder.CurrentRow Is Nothing Then Exit Sub
+        BPFeldname = CStr(DGVBPFelder.CurrentRow.Cells(0).Value)
         Try
             LblWert.Text = BPFeldname
             If BPDataset.RecordCount = 0 Then

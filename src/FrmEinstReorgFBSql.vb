@@ -221,7 +221,7 @@ Public Class FrmEinstReorgFBSql
             End If
 
             Try
-                Tabname = LBox_FBsqltabellen.SelectedItem.ToString
+                Tabname = LBox_FBsqltabellen.SelectedItem.ToString.Trim
             Catch ex As Exception
                 MessageBox.Show("Der Tabname kann nicht aufgelöst werden - es sollte eigentlich der Name aus der Liste sein: " & ex.Message)
                 Exit Sub

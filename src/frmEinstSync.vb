@@ -520,8 +520,8 @@ Fehler:
 
         ErrorFelder.Clear()
 
-        ' Must match the text Feldzuweisung_Textchange shows for an unknown sample.
-        If LblVorschau.Text = "<DIE VORSCHAUNUMMER KANN NICHT GEFUNDEN WERDEN - BITTE GÜLTIGE NUMMER EINTRAGEN>" Then
+        ' The pink combo marks an unknown sample, whichever of the two texts the preview shows.
+        If ComboVorschauDemoNr.BackColor = Color.LightPink Then
             MessageBox.Show("Keine gültige Vorschaunummer ausgewählt - die Prüfung kann nicht erfolgen.")
             Exit Sub
         End If

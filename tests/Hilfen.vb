@@ -84,6 +84,33 @@ Friend Module Hilfen
     End Function
 
     ''' <summary>
+    ''' Führt Aktion aus; den ersten modalen Dialog (kein Meldungsfenster), den sie zeigt, füllt es
+    ''' aus: Eingabe in sein Textfeld, dann sein AcceptButton (OK). Liefert den Text, der vorher im
+    ''' Textfeld stand (Nothing, wenn kein Dialog erschien).
+    ''' </summary>
+    Public Function Dialog_ausfuellen(Aktion As Action, Eingabe As String) As String
+        Dim Vorher As String = Nothing
+        Dim Uhr As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler Uhr.Tick,
+            Sub()
+                Dim F As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(D) D.Modal AndAlso D.Visible AndAlso D.GetType.Name <> "MessageBoxForm")
+                If F Is Nothing Then Exit Sub
+                Uhr.Stop()
+                Dim Feld As TextBox = F.Controls.OfType(Of TextBox).First
+                Vorher = Feld.Text
+                Feld.Text = Eingabe
+                F.AcceptButton.PerformClick()
+            End Sub
+        Uhr.Start()
+        Try
+            Aktion()
+        Finally
+            Uhr.Stop()
+        End Try
+        Return Vorher
+    End Function
+
+    ''' <summary>
     ''' Startet das Programm wie My.Application: Splash, nach dessen Timer der Login, der die
     ''' Datenbank öffnet; "Anmelden" öffnet das Hauptfenster. Nur einmal je Testlauf.
     ''' </summary>

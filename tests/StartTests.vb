@@ -2,9 +2,10 @@ Imports System.Threading
 
 ''' <summary>
 ''' Job 1 und 4: Start über Splash und Login ins Hauptfenster, Datenbank-Update, Statusleiste,
-''' AutoLogon-Schalter, Lizenzsperre des Abgleichs.
+''' AutoLogon-Schalter, Lizenzsperre des Abgleichs. Läuft als erste Klasse: ihr Start ist der erste des
+''' Testlaufs, noch ohne eingerichtete Telefonanlage.
 ''' </summary>
-<TestFixture>
+<TestFixture, Order(1)>
 Public Class StartTests
 
     <Test>
@@ -33,12 +34,18 @@ Public Class StartTests
                 Dim Fenster As String = Programm_im_eigenen_Prozess(Ordner, "").Value
                 Xdotool("windowsize " & Fenster & " 800 500")
                 Xdotool("windowmove " & Fenster & " 60 50")
+                Assert.IsTrue(Warten(Function() Xdotool("getwindowgeometry " & Fenster).Contains("Position: 60,50"), 10))
                 Thread.Sleep(1000)
                 Xdotool("mousemove --window " & Fenster & " 20 14 click 1") ' Menü "Beenden"
                 Assert.IsTrue(Warten(Function() Xdotool("search --onlyvisible --name ""^Yeastar b.+ro\+$""") = "", 30), "Beenden schließt das Programm nicht.")
                 Fenster = Programm_im_eigenen_Prozess(Ordner, "").Value
-                StringAssert.Contains("Position: 60,50", Xdotool("getwindowgeometry " & Fenster))
-                StringAssert.Contains("Geometry: 800x500", Xdotool("getwindowgeometry " & Fenster))
+                Dim Geometrie As String = ""
+                Warten(Function()
+                           Geometrie = Xdotool("getwindowgeometry " & Fenster)
+                           Return Geometrie.Contains("Position: 60,50") AndAlso Geometrie.Contains("Geometry: 800x500")
+                       End Function, 10)
+                StringAssert.Contains("Position: 60,50", Geometrie)
+                StringAssert.Contains("Geometry: 800x500", Geometrie)
                 Xdotool("mousemove --window " & Fenster & " 20 14 click 1")
             End Sub)
     End Sub
