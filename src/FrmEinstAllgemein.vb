@@ -163,7 +163,7 @@ FormularGeoeffnet:
 
     End Sub
 
-    Private Sub ToolStripMenuItemMaximaleProtokollierung_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripMenuItemMaximaleProtokollierung_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemMaximaleProtokollierung.Click
         If ToolStripMenuItemMaximaleProtokollierung.Checked Then
             ' CheckOnClick has already toggled Checked when Click fires, so this reads the new
             ' state.

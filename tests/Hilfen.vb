@@ -68,7 +68,8 @@ Friend Module Hilfen
                     Texte.Add(CStr(F.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(F)))
                     Dim Antwort As DialogResult = If(Texte.Count <= Antworten.Length, Antworten(Texte.Count - 1), DialogResult.OK)
                     Dim Knöpfe = CType(F.GetType.GetField("buttons", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(F), Button())
-                    Dim Knopf = Knöpfe.FirstOrDefault(Function(K) K IsNot Nothing AndAlso K.DialogResult = Antwort)
+                    ' Monos Meldungsfenster setzt DialogResult der Knöpfe nicht verlässlich: der Text zählt.
+                    Dim Knopf = Knöpfe.FirstOrDefault(Function(K) K IsNot Nothing AndAlso K.Text.Replace("&", "") = Antwort.ToString)
                     If Knopf Is Nothing Then Knopf = Knöpfe.First(Function(K) K IsNot Nothing)
                     Knopf.PerformClick()
                 Next
@@ -151,6 +152,21 @@ Friend Module Hilfen
     Public Function Geoeffnet() As String
         Return If(File.Exists(XdgOpenLog), File.ReadAllText(XdgOpenLog), "")
     End Function
+
+    ''' <summary>
+    ''' Die Menüs öffnen die Anleitung in Application.StartupPath, im Testlauf dem Ordner des
+    ''' Testrunners: Mit_Anleitung legt die vom Build kopierte Anleitung für Aktion dorthin.
+    ''' </summary>
+    Public ReadOnly Anleitung As String = Path.Combine(Application.StartupPath, "YeastarBP Anleitung.pdf")
+
+    Public Sub Mit_Anleitung(Aktion As Action)
+        File.Copy(Path.Combine(TestContext.CurrentContext.TestDirectory, "YeastarBP Anleitung.pdf"), Anleitung, True)
+        Try
+            Aktion()
+        Finally
+            File.Delete(Anleitung)
+        End Try
+    End Sub
 
     Public Sub Programm_starten()
         If Formulare.FrmHauptForm.Visible Then Exit Sub

@@ -2,6 +2,8 @@
 # Baut alles und führt alle Tests unter Mono und Xvfb aus; letzte Zeile: "N passed, N failed".
 set -e
 source "$(dirname "$0")/umgebung.sh"
+# Der Fernwartungstest lädt von der fest eingetragenen Adresse des Herstellers (Stand-in auf 127.0.0.1:443).
+grep -q updates.vendor.example /etc/hosts || echo "127.0.0.1 updates.vendor.example" >> /etc/hosts
 cd "$ROOT/tests"
 rm -f TestResult.xml
 set +e
