@@ -21,6 +21,7 @@ Partial Class FrmDownload
     Private Sub InitializeComponent()
         Me.lblStatus = New System.Windows.Forms.Label()
         Me.ProgressBar = New System.Windows.Forms.ProgressBar()
+        Me.cmdSchliessen = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
         'lblStatus
@@ -35,13 +36,22 @@ Partial Class FrmDownload
         Me.ProgressBar.Name = "ProgressBar"
         Me.ProgressBar.Size = New System.Drawing.Size(396, 23)
         '
+        'cmdSchliessen
+        '
+        Me.cmdSchliessen.Location = New System.Drawing.Point(313, 87)
+        Me.cmdSchliessen.Name = "cmdSchliessen"
+        Me.cmdSchliessen.Size = New System.Drawing.Size(95, 25)
+        Me.cmdSchliessen.TabIndex = 0
+        Me.cmdSchliessen.Text = "Schließen"
+        '
         'FrmDownload
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(420, 90)
+        Me.ClientSize = New System.Drawing.Size(420, 124)
         Me.Controls.Add(Me.lblStatus)
         Me.Controls.Add(Me.ProgressBar)
+        Me.Controls.Add(Me.cmdSchliessen)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
@@ -55,4 +65,5 @@ Partial Class FrmDownload
 
     Friend WithEvents lblStatus As System.Windows.Forms.Label
     Friend WithEvents ProgressBar As System.Windows.Forms.ProgressBar
+    Friend WithEvents cmdSchliessen As System.Windows.Forms.Button
 End Class

@@ -32,4 +32,8 @@ Public Class FrmDownload
             lblStatus.Text = Meldung
         End Try
     End Sub
+
+    Private Sub cmdSchliessen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSchliessen.Click
+        Close()
+    End Sub
 End Class

@@ -90,6 +90,7 @@ Public Class FrmEinstYeastarAPI
 
         ' Teste Verbindung
         FBHashProgrammParameter.Clear() ' um Parameter neu zu Laden..
+        YeastarToken = "" ' ... und mit den eingegebenen Werten neu anzumelden
 
         ' An empty string means the token was obtained; anything else is the error text.
         msg = YeastarAPI_GetToken()

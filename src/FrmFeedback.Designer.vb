@@ -22,6 +22,7 @@ Partial Class FrmFeedback
         Me.txtNachricht = New System.Windows.Forms.TextBox()
         Me.cmdSenden = New System.Windows.Forms.Button()
         Me.lblStatus = New System.Windows.Forms.Label()
+        Me.cmdSchliessen = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
         'txtNachricht
@@ -37,7 +38,7 @@ Partial Class FrmFeedback
         'cmdSenden
         '
         Me.cmdSenden.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.cmdSenden.Location = New System.Drawing.Point(393, 263)
+        Me.cmdSenden.Location = New System.Drawing.Point(292, 263)
         Me.cmdSenden.Name = "cmdSenden"
         Me.cmdSenden.Size = New System.Drawing.Size(95, 25)
         Me.cmdSenden.TabIndex = 1
@@ -48,7 +49,16 @@ Partial Class FrmFeedback
         Me.lblStatus.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.lblStatus.Location = New System.Drawing.Point(12, 263)
         Me.lblStatus.Name = "lblStatus"
-        Me.lblStatus.Size = New System.Drawing.Size(375, 30)
+        Me.lblStatus.Size = New System.Drawing.Size(274, 30)
+        '
+        'cmdSchliessen
+        '
+        Me.cmdSchliessen.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdSchliessen.Location = New System.Drawing.Point(393, 263)
+        Me.cmdSchliessen.Name = "cmdSchliessen"
+        Me.cmdSchliessen.Size = New System.Drawing.Size(95, 25)
+        Me.cmdSchliessen.TabIndex = 2
+        Me.cmdSchliessen.Text = "Schließen"
         '
         'FrmFeedback
         '
@@ -58,6 +68,7 @@ Partial Class FrmFeedback
         Me.Controls.Add(Me.txtNachricht)
         Me.Controls.Add(Me.cmdSenden)
         Me.Controls.Add(Me.lblStatus)
+        Me.Controls.Add(Me.cmdSchliessen)
         Me.Name = "FrmFeedback"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Anregungen / Probleme melden"
@@ -69,4 +80,5 @@ Partial Class FrmFeedback
     Friend WithEvents txtNachricht As System.Windows.Forms.TextBox
     Friend WithEvents cmdSenden As System.Windows.Forms.Button
     Friend WithEvents lblStatus As System.Windows.Forms.Label
+    Friend WithEvents cmdSchliessen As System.Windows.Forms.Button
 End Class

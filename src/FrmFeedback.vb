@@ -27,4 +27,8 @@ Public Class FrmFeedback
         Protokoll.WriteEntry(Meldung, 999)
         lblStatus.Text = Meldung
     End Sub
+
+    Private Sub cmdSchliessen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSchliessen.Click
+        Close()
+    End Sub
 End Class

@@ -47,11 +47,11 @@ Public Class FrmHauptForm
             'Größe festlegen / Fenster bereinigen
             ' The stored place applies, not the designer's CenterScreen (Mono centres after Load).
             Me.StartPosition = FormStartPosition.Manual
-            If Me.Height < 200 Then
-                Me.Height = 200
+            If Me.Height < Me.MinimumSize.Height Then
+                Me.Height = Me.MinimumSize.Height
             End If
-            If Me.Width < 400 Then
-                Me.Width = 400
+            If Me.Width < Me.MinimumSize.Width Then
+                Me.Width = Me.MinimumSize.Width
             End If
             ' Negative positions are reset to zero so the top-left corner of the window stays on
             ' screen.
@@ -351,6 +351,7 @@ Public Class FrmHauptForm
             .URL_PHP_BETA = ""
             .URL_PHP_FULL = "https://updates.vendor.example/Dateien/V5/" & mdlVerschlüsselung.CSProgrammName & "/" & mdlVerschlüsselung.CSProgrammName & ".php"
             .ChangeURLPath = "https://updates.vendor.example/Dateien/V5/" & mdlVerschlüsselung.CSProgrammName & "/" & mdlVerschlüsselung.CSProgrammName & "Change.txt"
+            .Silent = False
 
             If IsIde() Then
                 MessageBox.Show("Bei der ISIDE Version wird immer eine neue Version gefunden: Aktuelle Version: " & (1003).ToString)

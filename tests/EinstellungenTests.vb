@@ -92,7 +92,6 @@ Public Class EinstellungenTests
     <Test>
     Public Sub Test_der_Verbindung_zeigt_Token_und_Geraet_gruen()
         Dim Seite = Seite_oeffnen()
-        YeastarToken = ""
         Seite.CmdYeastarAPITest.PerformClick()
         Dim Zeilen = Seite.TxtAPITestProtokoll.Lines
         CollectionAssert.AreEqual({"Gerätename: S20-Ersatz", "Firmwareversion: 36", "Hardwareversion: 40.2.1.2", "Seriennummer: 3631ERSATZ01"}, Zeilen.Take(4))
@@ -105,13 +104,16 @@ Public Class EinstellungenTests
     <Test>
     Public Sub Test_der_Verbindung_meldet_falsches_Kennwort_und_Adresse_ohne_https()
         Dim Seite = Seite_oeffnen()
+        Seite.CmdYeastarAPITest.PerformClick()
+        ' Jeder Test meldet sich mit den eingegebenen Werten an, auch wenn noch ein Token gilt.
         Seite.TxtAPIPassword.Text = "falsch"
-        YeastarToken = "" ' sonst gilt der Token einer früheren Anmeldung noch 28 Minuten
         Seite.CmdYeastarAPITest.PerformClick()
         StringAssert.Contains("Die Fehlernummer: 20003 bedeutet, dass der Benutzername oder das Kennwort falsch sind.", Seite.TxtAPITestProtokoll.Text)
         Assert.AreEqual(Color.LightPink, Seite.TxtAPITestProtokoll.BackColor)
-
         Seite.TxtAPIPassword.Text = "api123"
+        Seite.CmdYeastarAPITest.PerformClick()
+        Assert.AreEqual(Color.LightGreen, Seite.TxtAPITestProtokoll.BackColor)
+
         Seite.TxtYeastaradresse.Text = "127.0.0.1"
         Dim Hinweis = "Die Web-Adresse der Telefonanlage fängt nicht mit https:// an..."
         CollectionAssert.AreEqual({Hinweis}, Meldungen(Sub() Seite.CmdYeastarAPITest.PerformClick()))

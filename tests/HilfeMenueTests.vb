@@ -72,18 +72,26 @@ Public Class HilfeMenueTests
             .Silent = Silent
         End With
         Dim Checker As New FrmCheckforUpdates
-        Dim Sichtbar As Boolean
+        Dim Antwort As DialogResult
+        Gezeigt = Gezeigtes_Updatefenster(Sub() Antwort = Checker.ShowDialog()) IsNot Nothing
+        Ergebnis = Antwort
+        Return Checker
+    End Function
+
+    ''' <summary>Führt Aktion aus; liefert das FrmCheckforUpdates, das dabei erschien (und geschlossen wurde), sonst Nothing.</summary>
+    Private Function Gezeigtes_Updatefenster(Aktion As Action) As FrmCheckforUpdates
+        Dim Sichtbar As FrmCheckforUpdates = Nothing
         Dim Uhr As New Windows.Forms.Timer With {.Interval = 100}
         AddHandler Uhr.Tick, Sub()
-                                 If Not Checker.Visible Then Exit Sub
-                                 Sichtbar = True
-                                 Checker.cmdSchliessen.PerformClick()
+                                 Dim Fenster = Application.OpenForms.OfType(Of FrmCheckforUpdates).FirstOrDefault(Function(F) F.Visible)
+                                 If Fenster Is Nothing Then Exit Sub
+                                 Sichtbar = Fenster
+                                 Fenster.cmdSchliessen.PerformClick()
                              End Sub
         Uhr.Start()
-        Ergebnis = Checker.ShowDialog()
+        Aktion()
         Uhr.Stop()
-        Gezeigt = Sichtbar
-        Return Checker
+        Return Sichtbar
     End Function
 
     Private Sub Version_bereitstellen(Text As String)
@@ -133,6 +141,21 @@ Public Class HilfeMenueTests
         Updatefenster(WebAdresse, True, True, Ergebnis, Gezeigt)
         Assert.AreEqual(DialogResult.No, Ergebnis)
         Assert.IsFalse(Gezeigt)
+    End Sub
+
+    ''' <summary>
+    ''' Nach der stillen Prüfung beim Start (aktuelle Version) zeigt der Menüpunkt sein Fenster
+    ''' trotzdem. Der Menüpunkt fragt fest https://updates.vendor.example.
+    ''' </summary>
+    <Test>
+    Public Sub Auf_neue_Version_pruefen_zeigt_nach_der_stillen_Startpruefung_das_Fenster()
+        Herstellerserver()
+        Dim Ergebnis As DialogResult, Gezeigt As Boolean
+        Version_bereitstellen("1003")
+        Updatefenster(WebAdresse, True, True, Ergebnis, Gezeigt)
+        Dim Fenster = Gezeigtes_Updatefenster(Sub() Formulare.FrmHauptForm.ToolStripMenuItemAufNeueVersionPrüfen.PerformClick())
+        Assert.IsNotNull(Fenster, "Das Fenster der Prüfung erscheint nicht.")
+        StringAssert.Contains("1003", Fenster.lblVersion.Text) ' aktuelle oder neuere Version, je nach Server
     End Sub
 
     <Test>
@@ -201,18 +224,22 @@ Public Class HilfeMenueTests
     End Sub
 
     ''' <summary>
-    ''' Die Fernwartung kommt fest von https://updates.vendor.example (Port 443): der Name muss auf
-    ''' 127.0.0.1 zeigen (/etc/hosts wie tools/start.sh und .ci/run). Der Test startet dort den
-    ''' Web-Stand-in; läuft schon einer (tools/start.sh), lädt er von diesem.
+    ''' Die Menüs laden fest von https://updates.vendor.example (Port 443): der Name muss auf
+    ''' 127.0.0.1 zeigen (/etc/hosts wie tools/start.sh und .ci/run). Dort startet der Web-Stand-in;
+    ''' läuft schon einer (tools/start.sh), liefert dieser.
     ''' </summary>
-    <Test>
-    Public Sub Fernwartung_wird_geladen_und_ihr_Fenster_erscheint()
+    Private Sub Herstellerserver()
         Assert.Contains(IPAddress.Loopback, Dns.GetHostAddresses("updates.vendor.example"), "updates.vendor.example zeigt nicht auf 127.0.0.1 (/etc/hosts).")
         If Verbindbar(443) Then
-            TestContext.Progress.WriteLine("Port 443 ist belegt: die Fernwartung kommt vom schon laufenden Web-Stand-in.")
+            TestContext.Progress.WriteLine("Port 443 ist belegt: es liefert der schon laufende Web-Stand-in.")
         Else
             Webserver_starten(443)
         End If
+    End Sub
+
+    <Test>
+    Public Sub Fernwartung_wird_geladen_und_ihr_Fenster_erscheint()
+        Herstellerserver()
         Dim Datei = Path.Combine(CommonAppDataFolder, "Fernwartung", "Fernwartung.exe")
         Dim Prozesse = Function() Directory.GetDirectories("/proc").Where(Function(Ordner)
                                                                              Try

@@ -16,6 +16,8 @@ Public Class StartTests
         Assert.AreEqual(GetProgrammversion(False), Haupt.LblStatusleiste_Programmversion.Text)
         Assert.AreEqual("Keine Lizenz gefunden", Haupt.lblToolStripStatusLizenzende.Text)
         StringAssert.Contains("???", Haupt.Statusleiste_yeastarversion.Text)
+        ' Ohne gespeicherte Größe mindestens die MinimumSize des Designers, wie unter Windows.
+        Assert.That(Haupt.Size.Width >= 1100 AndAlso Haupt.Size.Height >= 800, "Hauptfenster zu klein: " & Haupt.Size.ToString)
         ' Das Update beim Start hebt die neue Datenbank auf Version 2 und ergänzt N_KONTAKTE.
         Assert.AreEqual(2, CInt(FBGetProgrammParameter("DBVERSION", FBProgramParameterType.INTEGER, "APPPARAMETER", Nothing)))
         Assert.IsTrue(FBExistsField("N_KONTAKTE", "STDKZ", Nothing, True))
@@ -32,7 +34,7 @@ Public Class StartTests
         Im_eigenen_Prozess(
             Sub(Ordner)
                 Dim Fenster As String = Programm_im_eigenen_Prozess(Ordner, "").Value
-                Xdotool("windowsize " & Fenster & " 800 500")
+                Xdotool("windowsize " & Fenster & " 1200 900")
                 Xdotool("windowmove " & Fenster & " 60 50")
                 Assert.IsTrue(Warten(Function() Xdotool("getwindowgeometry " & Fenster).Contains("Position: 60,50"), 10))
                 Thread.Sleep(1000)
@@ -42,10 +44,10 @@ Public Class StartTests
                 Dim Geometrie As String = ""
                 Warten(Function()
                            Geometrie = Xdotool("getwindowgeometry " & Fenster)
-                           Return Geometrie.Contains("Position: 60,50") AndAlso Geometrie.Contains("Geometry: 800x500")
+                           Return Geometrie.Contains("Position: 60,50") AndAlso Geometrie.Contains("Geometry: 1200x900")
                        End Function, 10)
                 StringAssert.Contains("Position: 60,50", Geometrie)
-                StringAssert.Contains("Geometry: 800x500", Geometrie)
+                StringAssert.Contains("Geometry: 1200x900", Geometrie)
                 Xdotool("mousemove --window " & Fenster & " 20 14 click 1")
             End Sub)
     End Sub
