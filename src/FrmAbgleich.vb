@@ -1169,7 +1169,7 @@ Fehlerpunkt:
         ' --------------------
         If IsNothing(FBDataset.Tables("N_KONTAKTE")) = True Then
             e.Result = 50
-            GoTo Ende
+            Exit Sub
         End If
 
         Anzahl = FBDataset.Tables("N_KONTAKTE").Rows.Count

@@ -219,8 +219,8 @@ Public Class FrmEinstReorgBPTabellen
         PBarFortschritt.Maximum = BPArtikel.RecordCount + 1
         PBarFortschritt.Value = 0
         PBarFortschritt.Visible = True
-        ' Any exception ends the scan at the current article. The closing message is shown either
-        ' way.
+        ' Any exception ends the scan at the current article. The closing message then names that
+        ' article and the error.
         Try
             While Not BPArtikel.Eof
                 AktuellerArtikel = mdlAllgemein.StringNOTDBNull(BPArtikel.Fields.Item("ARTNR").Text, "")
@@ -293,7 +293,8 @@ Public Class FrmEinstReorgBPTabellen
                             End If
                         End If
                     Catch ex As Exception
-
+                        mdlAllgemein.Protokoll.WriteErrorEntry("Beim Artikel: " + AktuellerArtikel + " konnte das Feld ArtNrAMV nicht geleert werden: " + ex.Message)
+                        BPArtikel.Cancel()
                     End Try
                 End If
 
@@ -307,11 +308,13 @@ Public Class FrmEinstReorgBPTabellen
 
                 End Try
             End While
+            Meldung = "Alle Artikel wurden geprüft."
         Catch ex As Exception
-
+            Meldung = "Die Prüfung wurde beim Artikel " + AktuellerArtikel + " abgebrochen: " + ex.Message
+            mdlAllgemein.Protokoll.WriteErrorEntry(Meldung)
         End Try
         PBarFortschritt.Visible = False
-        MessageBox.Show("Alle Artikel wurden geprüft.")
+        MessageBox.Show(Meldung)
     End Sub
 
     Private Sub CmdDSFirst_Click(sender As Object, e As EventArgs) Handles CmdDSFirst.Click

@@ -274,7 +274,7 @@ Public Class FrmEinstReorgFBSql
                 ' This shows loaded rows against total rows, e.g. "KUNDEN: 10 / 2500 Datensätze".
                 DGVFBSQL.HeaderText = Tabname.Trim & ": " & FBDataset.Tables(Tabname).Rows.Count.ToString & " / " & Recordcount.ToString & " Datensätze"
             Catch ex As Exception
-
+                MessageBox.Show("Fehler bei der Abfrage: " & ex.Message)
             End Try
 
         End If

@@ -9,10 +9,12 @@ Imports YeastarBP.MdlFBDatenbank
 Public Class FrmHauptForm
     Private Sub FrmHauptForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         'Größe des Fensters speichern
-        FBSetProgrammParameter("FRMHAUPTFORM_LEFT", FBProgramParameterType.INTEGER, Me.Left, "APPPARAMETER", Nothing)
-        FBSetProgrammParameter("FRMHAUPTFORM_TOP", FBProgramParameterType.INTEGER, Me.Top, "APPPARAMETER", Nothing)
-        FBSetProgrammParameter("FRMHAUPTFORM_HEIGHT", FBProgramParameterType.INTEGER, Me.Height, "APPPARAMETER", Nothing)
-        FBSetProgrammParameter("FRMHAUPTFORM_WIDTH", FBProgramParameterType.INTEGER, Me.Width, "APPPARAMETER", Nothing)
+        If Me.WindowState <> FormWindowState.Minimized Then
+            FBSetProgrammParameter("FRMHAUPTFORM_LEFT", FBProgramParameterType.INTEGER, Me.Left, "APPPARAMETER", Nothing)
+            FBSetProgrammParameter("FRMHAUPTFORM_TOP", FBProgramParameterType.INTEGER, Me.Top, "APPPARAMETER", Nothing)
+            FBSetProgrammParameter("FRMHAUPTFORM_HEIGHT", FBProgramParameterType.INTEGER, Me.Height, "APPPARAMETER", Nothing)
+            FBSetProgrammParameter("FRMHAUPTFORM_WIDTH", FBProgramParameterType.INTEGER, Me.Width, "APPPARAMETER", Nothing)
+        End If
 
         ' AnzeigeFormular holds the single sub-form currently shown. Whichever of these forms is
         ' loaded, closing that reference closes it before the program ends.

@@ -5,8 +5,8 @@
 Module MdlChilkat
     Public ChilKatHTTP As Chilkat.Http
     Public ChilkatJSON As Chilkat.JsonObject
-    ''' <summary>True solange ein Aufruf ChilKatHTTP und ChilkatJSON benutzt.</summary>
-    Public ChilkatHTTP_Execute As Boolean
+    ''' <summary>Hält jeder Aufruf, der ChilKatHTTP und ChilkatJSON benutzt, von der Anfrage bis die Antwort gelesen ist.</summary>
+    Public ReadOnly ChilkatSperre As New Object
 
     ''' <summary>Beim Programmstart (FrmSplashScreen) aufgerufen.</summary>
     Public Sub ChilkatGLOB_Unlock_and_initialize()

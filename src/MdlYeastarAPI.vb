@@ -1,8 +1,9 @@
 Imports Chilkat
 
 ''' <summary>
-''' All functions here share the token, the ChilkatJSON object and the ChilKatHTTP client. Each
-''' public function returns an empty string on success. On failure it returns an error text, which
+''' All functions here share the token, the ChilkatJSON object and the ChilKatHTTP client; each
+''' call holds ChilkatSperre from building its request until it has read the answer. Each public
+''' function returns an empty string on success. On failure it returns an error text, which
 ''' is also written to Protokoll.
 ''' </summary>
 Module MdlYeastarAPI
@@ -208,7 +209,6 @@ Module MdlYeastarAPI
     Public Function YeastarAPI_GetToken() As String
 
         Dim strTokenRAW As String
-        Dim UM1 As Integer
         Dim Fehler_YeastarAPI_GetToken As String
 
         ' The error code table is filled on the first token request, or whenever it is still
@@ -264,122 +264,115 @@ Module MdlYeastarAPI
         End Try
 
         '**Json erstellen lassen
-        ChilkatHTTP_Unlock_and_initialize()
-        ' ChilkatJSON is shared, so it is cleared before each request body is built, which keeps
-        ' fields from another request out of this one.
-        ChilkatJSON.Clear()
-        ChilkatJSON.UpdateString("username", Yeastar_HTTP_User)
-        ChilkatJSON.UpdateString("password", ReqHasch)
-        ChilkatJSON.UpdateString("port", Yeastar_HTTP_ResponsePort)
-        ChilkatJSON.UpdateString("version", "2.0.0")
+        SyncLock ChilkatSperre
+            ChilkatHTTP_Unlock_and_initialize()
+            ' ChilkatJSON is shared, so it is cleared before each request body is built, which keeps
+            ' fields from another request out of this one.
+            ChilkatJSON.Clear()
+            ChilkatJSON.UpdateString("username", Yeastar_HTTP_User)
+            ChilkatJSON.UpdateString("password", ReqHasch)
+            ChilkatJSON.UpdateString("port", Yeastar_HTTP_ResponsePort)
+            ChilkatJSON.UpdateString("version", "2.0.0")
 
-        '*je nach dem wie lange der letze Zugriff her ist eine Pause einbauen
-        For UM1 = 0 To 499
-            If Not ChilkatHTTP_Execute Then Exit For
-            System.Threading.Thread.Sleep(UM1)
-        Next
+            ' The connect timeout is in seconds. It is set on the shared client only here, so it also
+            ' applies to later requests made with the same instance.
+            ChilKatHTTP.ConnectTimeout = 10 'Sekunden
 
-        ' The connect timeout is in seconds. It is set on the shared client only here, so it also
-        ' applies to later requests made with the same instance.
-        ChilKatHTTP.ConnectTimeout = 10 'Sekunden
+            ' The address setting must hold scheme and host without a trailing slash or port, because
+            ' the port is appended after a colon and the path follows directly.
+            Dim resp As HttpResponse = ChilKatHTTP.PostJson3(Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & "/api/v2.0.0/login", "application/json", ChilkatJSON)
 
-        'setzt die Sperre auf 'in Zugriff'
-        ChilkatHTTP_Execute = True
-        ' The address setting must hold scheme and host without a trailing slash or port, because
-        ' the port is appended after a colon and the path follows directly.
-        Dim resp As HttpResponse = ChilKatHTTP.PostJson3(Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & "/api/v2.0.0/login", "application/json", ChilkatJSON)
-        ChilkatHTTP_Execute = False 'aktuell nicht in Zugriff
+            'Fehler Prüfung.... 
+            If CBool(ChilKatHTTP.LastMethodSuccess <> True) Then
+                'Fehler beim Verbindungsaufbau
+                Fehler_YeastarAPI_GetToken = "!Ein Fehler ist aufgetreten beim Versuch einen Zugriffstoken der von der Telefonanlage zu erhalten: " & vbNewLine
+                Fehler_YeastarAPI_GetToken &= "Adresse: " & Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & vbNewLine
+                If Not IsNothing(resp) Then
+                    Fehler_YeastarAPI_GetToken &= "Responseheader: " & resp.Header & vbNewLine
+                    Fehler_YeastarAPI_GetToken &= "Response: " & resp.BodyStr & vbNewLine
+                End If
+                Fehler_YeastarAPI_GetToken &= "PostHTTP Fehler: " & vbNewLine
+                Fehler_YeastarAPI_GetToken &= ChilKatHTTP.LastErrorText
+                GoTo Fehler
+            End If
 
-        'Fehler Prüfung.... 
-        If CBool(ChilKatHTTP.LastMethodSuccess <> True) Then
-            'Fehler beim Verbindungsaufbau
-            Fehler_YeastarAPI_GetToken = "!Ein Fehler ist aufgetreten beim Versuch einen Zugriffstoken der von der Telefonanlage zu erhalten: " & vbNewLine
-            Fehler_YeastarAPI_GetToken &= "Adresse: " & Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & vbNewLine
-            If Not IsNothing(resp) Then
+
+            'Anfrage erfolgreich?
+            If CBool(resp.StatusCode <> 200) Then
+                'Fehler bei der Anfrage
+                Fehler_YeastarAPI_GetToken = "!Ein Fehler ist aufgetreten beim Versuch einen Zugriffstoken der von der Telefonanlage zu erhalten der Statuscode ist nicht 200 sondern:" & resp.StatusCode.ToString & vbNewLine
+                Fehler_YeastarAPI_GetToken &= "Adresse: " & Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & vbNewLine
+                If Not IsNothing(resp) Then
+                    Fehler_YeastarAPI_GetToken &= "Responseheader: " & resp.Header & vbNewLine
+                    Fehler_YeastarAPI_GetToken &= "Response: " & resp.BodyStr & vbNewLine
+                End If
+                Fehler_YeastarAPI_GetToken &= "PostHTTP Fehler: " & vbNewLine
+                Fehler_YeastarAPI_GetToken &= ChilKatHTTP.LastErrorText
+                GoTo Fehler
+            End If
+
+            resp.GetBodySb(RueckgabewertJSONAbfragen)
+
+            '***Rückgabesturktur in Chilkat Jason Objekt Kopieren.
+            ChilkatJSON.Clear()
+            Try
+                ' The same JSON object that held the request is cleared and reused to hold the
+                ' response.
+                ChilkatJSON.LoadSb(RueckgabewertJSONAbfragen)
+            Catch ex As Exception
+                Fehler_YeastarAPI_GetToken = "!Es gab einen Fehler beim Versuch die Rückgabedaten: " & RueckgabewertJSONAbfragen.ToString & " in ein JSON Object zu übernehmen." & vbNewLine
+
+                Fehler_YeastarAPI_GetToken &= "Adresse: " & Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & vbNewLine
                 Fehler_YeastarAPI_GetToken &= "Responseheader: " & resp.Header & vbNewLine
                 Fehler_YeastarAPI_GetToken &= "Response: " & resp.BodyStr & vbNewLine
-            End If
-            Fehler_YeastarAPI_GetToken &= "PostHTTP Fehler: " & vbNewLine
-            Fehler_YeastarAPI_GetToken &= ChilKatHTTP.LastErrorText
-            GoTo Fehler
-        End If
 
+                Fehler_YeastarAPI_GetToken &= "PostHTTP Fehler: " & vbNewLine
+                Fehler_YeastarAPI_GetToken &= ChilKatHTTP.LastErrorText
+                Fehler_YeastarAPI_GetToken &= ex.Message & vbNewLine
+                Fehler_YeastarAPI_GetToken &= "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
+                GoTo Fehler
+            End Try
 
-        'Anfrage erfolgreich?
-        If CBool(resp.StatusCode <> 200) Then
-            'Fehler bei der Anfrage
-            Fehler_YeastarAPI_GetToken = "!Ein Fehler ist aufgetreten beim Versuch einen Zugriffstoken der von der Telefonanlage zu erhalten der Statuscode ist nicht 200 sondern:" & resp.StatusCode.ToString & vbNewLine
-            Fehler_YeastarAPI_GetToken &= "Adresse: " & Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & vbNewLine
-            If Not IsNothing(resp) Then
+            ' Only the exact status text "Success" counts. HTTP 200 alone is not enough, because the
+            ' phone system reports its error codes inside the body.
+            If CBool(ChilkatJSON.StringOf("status") <> "Success") Then
+                Fehler_YeastarAPI_GetToken = "!Es gab einen Fehler beim Versuch einen Token von der Telefonanlage zu bekommen: " & RueckgabewertJSONAbfragen.ToString & vbNewLine
+                ' The hint for 20003 is added whenever that digit sequence appears anywhere in the
+                ' body text, not only in an error code field.
+                If RueckgabewertJSONAbfragen.ToString.Contains("20003") Then Fehler_YeastarAPI_GetToken &= vbNewLine & "Die Fehlernummer: 20003 bedeutet, dass der Benutzername oder das Kennwort falsch sind." & vbNewLine & vbNewLine
+
+                Fehler_YeastarAPI_GetToken &= "Adresse: " & Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & vbNewLine
                 Fehler_YeastarAPI_GetToken &= "Responseheader: " & resp.Header & vbNewLine
                 Fehler_YeastarAPI_GetToken &= "Response: " & resp.BodyStr & vbNewLine
+
+                Fehler_YeastarAPI_GetToken &= "PostHTTP Fehler: " & vbNewLine
+                Fehler_YeastarAPI_GetToken &= ChilKatHTTP.LastErrorText
+                Fehler_YeastarAPI_GetToken &= "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
+
+                GoTo Fehler
             End If
-            Fehler_YeastarAPI_GetToken &= "PostHTTP Fehler: " & vbNewLine
-            Fehler_YeastarAPI_GetToken &= ChilKatHTTP.LastErrorText
-            GoTo Fehler
-        End If
 
-        resp.GetBodySb(RueckgabewertJSONAbfragen)
+            Try
+                strTokenRAW = ChilkatJSON.StringOf("token")
+            Catch ex As Exception
+                Fehler_YeastarAPI_GetToken = "Fehler beim Versuch aus der JSON Struktur den Token zu bekommen: " & ex.Message
+                Fehler_YeastarAPI_GetToken &= RueckgabewertJSONAbfragen.ToString & vbNewLine
 
-        '***Rückgabesturktur in Chilkat Jason Objekt Kopieren.
-        ChilkatJSON.Clear()
-        Try
-            ' The same JSON object that held the request is cleared and reused to hold the
-            ' response.
-            ChilkatJSON.LoadSb(RueckgabewertJSONAbfragen)
-        Catch ex As Exception
-            Fehler_YeastarAPI_GetToken = "!Es gab einen Fehler beim Versuch die Rückgabedaten: " & RueckgabewertJSONAbfragen.ToString & " in ein JSON Object zu übernehmen." & vbNewLine
+                Fehler_YeastarAPI_GetToken &= "Adresse: " & Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & vbNewLine
+                Fehler_YeastarAPI_GetToken &= "Responseheader: " & resp.Header & vbNewLine
+                Fehler_YeastarAPI_GetToken &= "Response: " & resp.BodyStr & vbNewLine
 
-            Fehler_YeastarAPI_GetToken &= "Adresse: " & Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & vbNewLine
-            Fehler_YeastarAPI_GetToken &= "Responseheader: " & resp.Header & vbNewLine
-            Fehler_YeastarAPI_GetToken &= "Response: " & resp.BodyStr & vbNewLine
+                Fehler_YeastarAPI_GetToken &= "PostHTTP Fehler: " & vbNewLine
+                Fehler_YeastarAPI_GetToken &= ChilKatHTTP.LastErrorText
+                Fehler_YeastarAPI_GetToken &= "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
+                GoTo Fehler
+            End Try
 
-            Fehler_YeastarAPI_GetToken &= "PostHTTP Fehler: " & vbNewLine
-            Fehler_YeastarAPI_GetToken &= ChilKatHTTP.LastErrorText
-            Fehler_YeastarAPI_GetToken &= ex.Message & vbNewLine
-            Fehler_YeastarAPI_GetToken &= "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
-            GoTo Fehler
-        End Try
-
-        ' Only the exact status text "Success" counts. HTTP 200 alone is not enough, because the
-        ' phone system reports its error codes inside the body.
-        If CBool(ChilkatJSON.StringOf("status") <> "Success") Then
-            Fehler_YeastarAPI_GetToken = "!Es gab einen Fehler beim Versuch einen Token von der Telefonanlage zu bekommen: " & RueckgabewertJSONAbfragen.ToString & vbNewLine
-            ' The hint for 20003 is added whenever that digit sequence appears anywhere in the
-            ' body text, not only in an error code field.
-            If RueckgabewertJSONAbfragen.ToString.Contains("20003") Then Fehler_YeastarAPI_GetToken &= vbNewLine & "Die Fehlernummer: 20003 bedeutet, dass der Benutzername oder das Kennwort falsch sind." & vbNewLine & vbNewLine
-
-            Fehler_YeastarAPI_GetToken &= "Adresse: " & Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & vbNewLine
-            Fehler_YeastarAPI_GetToken &= "Responseheader: " & resp.Header & vbNewLine
-            Fehler_YeastarAPI_GetToken &= "Response: " & resp.BodyStr & vbNewLine
-
-            Fehler_YeastarAPI_GetToken &= "PostHTTP Fehler: " & vbNewLine
-            Fehler_YeastarAPI_GetToken &= ChilKatHTTP.LastErrorText
-            Fehler_YeastarAPI_GetToken &= "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
-
-            GoTo Fehler
-        End If
-
-        Try
-            strTokenRAW = ChilkatJSON.StringOf("token")
-        Catch ex As Exception
-            Fehler_YeastarAPI_GetToken = "Fehler beim Versuch aus der JSON Struktur den Token zu bekommen: " & ex.Message
-            Fehler_YeastarAPI_GetToken &= RueckgabewertJSONAbfragen.ToString & vbNewLine
-
-            Fehler_YeastarAPI_GetToken &= "Adresse: " & Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & vbNewLine
-            Fehler_YeastarAPI_GetToken &= "Responseheader: " & resp.Header & vbNewLine
-            Fehler_YeastarAPI_GetToken &= "Response: " & resp.BodyStr & vbNewLine
-
-            Fehler_YeastarAPI_GetToken &= "PostHTTP Fehler: " & vbNewLine
-            Fehler_YeastarAPI_GetToken &= ChilKatHTTP.LastErrorText
-            Fehler_YeastarAPI_GetToken &= "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
-            GoTo Fehler
-        End Try
-
-        ' The timestamp is taken when the token arrives, so the 28-minute reuse window starts
-        ' here.
-        YeastarTokenErhaltenZeit = Now()
-        YeastarToken = strTokenRAW
+            ' The timestamp is taken when the token arrives, so the 28-minute reuse window starts
+            ' here.
+            YeastarTokenErhaltenZeit = Now()
+            YeastarToken = strTokenRAW
+        End SyncLock
 
         Return ""
         Exit Function
@@ -441,7 +434,6 @@ Fehler:
     ''' <returns></returns>
     Public Function YeastarAPI_PBXInformation_Query() As String
         Dim RueckgabewertJSONAbfragen As New Chilkat.StringBuilder
-        Dim UM1 As Integer
         Dim Fehler As String
         Dim hshRueckgabeZellenWerte As New Hashtable
 
@@ -463,114 +455,107 @@ Fehler:
 
         '**Json erstellen lassen
 
-        ChilkatJSON.Clear()
+        SyncLock ChilkatSperre
+            ChilkatJSON.Clear()
 
 
-        '*je nach dem wie lange der letze Zugriff her ist eine Pause einbauen
-        For UM1 = 0 To 499
-            If Not ChilkatHTTP_Execute Then Exit For
-            System.Threading.Thread.Sleep(UM1)
-        Next
+            ' The device info request posts an empty JSON object, and the token travels in the query
+            ' string.
+            Dim Abfrageadresse As String = Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & "/api/v2.0.0/deviceinfo/query"
+            Dim resp As HttpResponse = ChilKatHTTP.PostJson3(Abfrageadresse & "?token=" & YeastarToken, "application/json;charset=utf-8", ChilkatJSON)
 
-        'setzt die Sperre auf 'in Zugriff'
-        ChilkatHTTP_Execute = True
-        ' The device info request posts an empty JSON object, and the token travels in the query
-        ' string.
-        Dim Abfrageadresse As String = Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & "/api/v2.0.0/deviceinfo/query"
-        Dim resp As HttpResponse = ChilKatHTTP.PostJson3(Abfrageadresse & "?token=" & YeastarToken, "application/json;charset=utf-8", ChilkatJSON)
-        ChilkatHTTP_Execute = False 'aktuell nicht in Zugriff
+            'Fehler Prüfung.... 
+            If CBool(ChilKatHTTP.LastMethodSuccess <> True) Then
+                'Fehler beim Verbindungsaufbau
+                Fehler = "!Ein Fehler ist aufgetreten beim Versuch die Versionsinformationen aus der Yeastar auszulesen " & vbNewLine
+                Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
+                If Not IsNothing(resp) Then
+                    Fehler &= "Responseheader: " & resp.Header & vbNewLine
+                    Fehler &= "Response: " & resp.BodyStr & vbNewLine
+                End If
+                Fehler &= "PostHTTP Fehler: " & vbNewLine
+                Fehler &= ChilKatHTTP.LastErrorText
+                GoTo Fehler
+            End If
 
-        'Fehler Prüfung.... 
-        If CBool(ChilKatHTTP.LastMethodSuccess <> True) Then
-            'Fehler beim Verbindungsaufbau
-            Fehler = "!Ein Fehler ist aufgetreten beim Versuch die Versionsinformationen aus der Yeastar auszulesen " & vbNewLine
-            Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
-            If Not IsNothing(resp) Then
+
+            'Anfrage erfolgreich?
+            If CBool(resp.StatusCode <> 200) Then
+                'Fehler bei der Anfrage
+                Fehler = "!Ein Fehler ist aufgetreten beim Versuch die Versionsinformationen aus der Yeastar auszulesen. Der Statuscode ist nicht 200 sondern:" & resp.StatusCode.ToString & vbNewLine
+                Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
+                If Not IsNothing(resp) Then
+                    Fehler &= "Responseheader: " & resp.Header & vbNewLine
+                    Fehler &= "Response: " & resp.BodyStr & vbNewLine
+                End If
+                Fehler &= "PostHTTP Fehler: " & vbNewLine
+                Fehler &= ChilKatHTTP.LastErrorText
+                GoTo Fehler
+            End If
+
+            resp.GetBodySb(RueckgabewertJSONAbfragen)
+
+            '***Rückgabesturktur in Chilkat Jason Objekt Kopieren.
+            ChilkatJSON.Clear()
+            Try
+                ChilkatJSON.LoadSb(RueckgabewertJSONAbfragen)
+            Catch ex As Exception
+                Fehler = "!Es gab einen Fehler beim Versuch Rückgabedaten: " & RueckgabewertJSONAbfragen.ToString & " beim Auslesen der Versionsinformationen in ein JSON Object zu übernehmen." & vbNewLine
+                Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
                 Fehler &= "Responseheader: " & resp.Header & vbNewLine
                 Fehler &= "Response: " & resp.BodyStr & vbNewLine
-            End If
-            Fehler &= "PostHTTP Fehler: " & vbNewLine
-            Fehler &= ChilKatHTTP.LastErrorText
-            GoTo Fehler
-        End If
+                Fehler &= "PostHTTP Fehler: " & vbNewLine
+                Fehler &= ChilKatHTTP.LastErrorText
+                Fehler &= ex.Message & vbNewLine
+                Fehler &= "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
+                GoTo Fehler
+            End Try
 
-
-        'Anfrage erfolgreich?
-        If CBool(resp.StatusCode <> 200) Then
-            'Fehler bei der Anfrage
-            Fehler = "!Ein Fehler ist aufgetreten beim Versuch die Versionsinformationen aus der Yeastar auszulesen. Der Statuscode ist nicht 200 sondern:" & resp.StatusCode.ToString & vbNewLine
-            Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
-            If Not IsNothing(resp) Then
+            If CBool(ChilkatJSON.StringOf("status") <> "Success") Then
+                Fehler = "!Es gab einen Fehler beim Versuch die Versionsinformationen aus der Telefonanlage auszulesen: " & RueckgabewertJSONAbfragen.ToString & vbNewLine
+                Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
                 Fehler &= "Responseheader: " & resp.Header & vbNewLine
                 Fehler &= "Response: " & resp.BodyStr & vbNewLine
+                Fehler &= "PostHTTP Fehler: " & vbNewLine
+                Fehler &= ChilKatHTTP.LastErrorText
+                Fehler &= "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
+                GoTo Fehler
             End If
-            Fehler &= "PostHTTP Fehler: " & vbNewLine
-            Fehler &= ChilKatHTTP.LastErrorText
-            GoTo Fehler
-        End If
 
-        resp.GetBodySb(RueckgabewertJSONAbfragen)
+            ' Results go only into the module-level YeastarPBXInfo, which callers read after an empty
+            ' return. firmwarever is read as an integer with IntOf, while the other version and time
+            ' values stay text.
+            Try
 
-        '***Rückgabesturktur in Chilkat Jason Objekt Kopieren.
-        ChilkatJSON.Clear()
-        Try
-            ChilkatJSON.LoadSb(RueckgabewertJSONAbfragen)
-        Catch ex As Exception
-            Fehler = "!Es gab einen Fehler beim Versuch Rückgabedaten: " & RueckgabewertJSONAbfragen.ToString & " beim Auslesen der Versionsinformationen in ein JSON Object zu übernehmen." & vbNewLine
-            Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
-            Fehler &= "Responseheader: " & resp.Header & vbNewLine
-            Fehler &= "Response: " & resp.BodyStr & vbNewLine
-            Fehler &= "PostHTTP Fehler: " & vbNewLine
-            Fehler &= ChilKatHTTP.LastErrorText
-            Fehler &= ex.Message & vbNewLine
-            Fehler &= "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
-            GoTo Fehler
-        End Try
+                ' devicename": "PBX-0005IP",
+                'sn": "YYYYYYYY",
+                'hardwarever ": "40.2.1.2",
+                'firmwarever": 36,
+                'systemtime ": "2021-06-24 11:55:03",
+                'uptime ": "20 days 14 hours 31 minutes",
+                'extensionstatus ": "1001/Idle,1002/Idle"
+                YeastarPBXInfo.devicname = ChilkatJSON.StringOf("deviceinfo.devicename")
+                YeastarPBXInfo.sn = ChilkatJSON.StringOf("deviceinfo.sn")
+                YeastarPBXInfo.hardwarever = ChilkatJSON.StringOf("deviceinfo.hardwarever")
+                YeastarPBXInfo.firmwarever = ChilkatJSON.IntOf("deviceinfo.firmwarever")
+                YeastarPBXInfo.systemtime = ChilkatJSON.StringOf("deviceinfo.systemtime")
+                YeastarPBXInfo.uptime = ChilkatJSON.StringOf("deviceinfo.uptime")
+                YeastarPBXInfo.extensionstatus = ChilkatJSON.StringOf("deviceinfo.extensionstatus")
+            Catch ex As Exception
+                ' On a read failure, name and serial carry the marker "FEHLER" and the other fields
+                ' are emptied, so values from an earlier query do not remain.
+                YeastarPBXInfo.devicname = "FEHLER"
+                YeastarPBXInfo.sn = "FEHLER"
+                YeastarPBXInfo.hardwarever = ""
+                YeastarPBXInfo.firmwarever = 0
+                YeastarPBXInfo.systemtime = ""
+                YeastarPBXInfo.uptime = ""
+                YeastarPBXInfo.extensionstatus = ""
 
-        If CBool(ChilkatJSON.StringOf("status") <> "Success") Then
-            Fehler = "!Es gab einen Fehler beim Versuch die Versionsinformationen aus der Telefonanlage auszulesen: " & RueckgabewertJSONAbfragen.ToString & vbNewLine
-            Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
-            Fehler &= "Responseheader: " & resp.Header & vbNewLine
-            Fehler &= "Response: " & resp.BodyStr & vbNewLine
-            Fehler &= "PostHTTP Fehler: " & vbNewLine
-            Fehler &= ChilKatHTTP.LastErrorText
-            Fehler &= "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
-            GoTo Fehler
-        End If
-
-        ' Results go only into the module-level YeastarPBXInfo, which callers read after an empty
-        ' return. firmwarever is read as an integer with IntOf, while the other version and time
-        ' values stay text.
-        Try
-
-            ' devicename": "PBX-0005IP",
-            'sn": "YYYYYYYY",
-            'hardwarever ": "40.2.1.2",
-            'firmwarever": 36,
-            'systemtime ": "2021-06-24 11:55:03",
-            'uptime ": "20 days 14 hours 31 minutes",
-            'extensionstatus ": "1001/Idle,1002/Idle"
-            YeastarPBXInfo.devicname = ChilkatJSON.StringOf("deviceinfo.devicename")
-            YeastarPBXInfo.sn = ChilkatJSON.StringOf("deviceinfo.sn")
-            YeastarPBXInfo.hardwarever = ChilkatJSON.StringOf("deviceinfo.hardwarever")
-            YeastarPBXInfo.firmwarever = ChilkatJSON.IntOf("deviceinfo.firmwarever")
-            YeastarPBXInfo.systemtime = ChilkatJSON.StringOf("deviceinfo.systemtime")
-            YeastarPBXInfo.uptime = ChilkatJSON.StringOf("deviceinfo.uptime")
-            YeastarPBXInfo.extensionstatus = ChilkatJSON.StringOf("deviceinfo.extensionstatus")
-        Catch ex As Exception
-            ' On a read failure, name and serial carry the marker "FEHLER" and the other fields
-            ' are emptied, so values from an earlier query do not remain.
-            YeastarPBXInfo.devicname = "FEHLER"
-            YeastarPBXInfo.sn = "FEHLER"
-            YeastarPBXInfo.hardwarever = ""
-            YeastarPBXInfo.firmwarever = 0
-            YeastarPBXInfo.systemtime = ""
-            YeastarPBXInfo.uptime = ""
-            YeastarPBXInfo.extensionstatus = ""
-
-            Fehler = "Es gab einen Fehler bei Auslesen der Rückgabewerte der Yeastar Anlage: " & ex.Message
-            GoTo Fehler
-        End Try
+                Fehler = "Es gab einen Fehler bei Auslesen der Rückgabewerte der Yeastar Anlage: " & ex.Message
+                GoTo Fehler
+            End Try
+        End SyncLock
 
         Return ""
 
@@ -588,7 +573,6 @@ Fehler:
     ''' <returns></returns>
     Public Function YeastarAPI_Call_Query(ByVal INorOUT As YeastarCallQueryEnum) As String
         Dim RueckgabewertJSONAbfragen As New Chilkat.StringBuilder
-        Dim UM1 As Integer
         Dim Fehler As String
 
         'Punkt 1 Token Prüfen/holen
@@ -607,112 +591,105 @@ Fehler:
 
         '**Json erstellen lassen
 
-        ChilkatJSON.Clear()
-        ' Only inbound is tested, so any other value of INorOUT sends "outbound".
-        If INorOUT = YeastarCallQueryEnum.inbound Then
-            ChilkatJSON.UpdateString("type", "inbound")
-        Else
-            ChilkatJSON.UpdateString("type", "outbound")
-        End If
-
-
-
-
-        '*je nach dem wie lange der letze Zugriff her ist eine Pause einbauen
-        For UM1 = 0 To 499
-            If Not ChilkatHTTP_Execute Then Exit For
-            System.Threading.Thread.Sleep(UM1)
-        Next
-
-        'setzt die Sperre auf 'in Zugriff'
-        ChilkatHTTP_Execute = True
-        Dim Abfrageadresse As String = Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & "/api/v2.0.0/call/query"
-        ' This only checks that the system answered with status "Success". The returned JSON stays
-        ' in the shared ChilkatJSON object until the next request clears it.
-        Dim resp As HttpResponse = ChilKatHTTP.PostJson3(Abfrageadresse & "?token=" & YeastarToken, "application/json;charset=utf-8", ChilkatJSON)
-        ChilkatHTTP_Execute = False 'aktuell nicht in Zugriff
-
-        'Fehler Prüfung.... 
-        If CBool(ChilKatHTTP.LastMethodSuccess <> True) Then
-            'Fehler beim Verbindungsaufbau
-            Fehler = "!Ein Fehler ist aufgetreten beim Versuch die Statistik aus der Yeastar auszulesen " & vbNewLine
+        SyncLock ChilkatSperre
+            ChilkatJSON.Clear()
+            ' Only inbound is tested, so any other value of INorOUT sends "outbound".
             If INorOUT = YeastarCallQueryEnum.inbound Then
-                Fehler &= "eingehende Gespräche sollten untersucht werden." & vbNewLine
+                ChilkatJSON.UpdateString("type", "inbound")
             Else
-                Fehler &= "ausgehende Gespräche sollten untersucht werden." & vbNewLine
+                ChilkatJSON.UpdateString("type", "outbound")
             End If
-            Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
-            If Not IsNothing(resp) Then
+
+
+
+
+            Dim Abfrageadresse As String = Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & "/api/v2.0.0/call/query"
+            ' This only checks that the system answered with status "Success". The returned JSON stays
+            ' in the shared ChilkatJSON object until the next request clears it.
+            Dim resp As HttpResponse = ChilKatHTTP.PostJson3(Abfrageadresse & "?token=" & YeastarToken, "application/json;charset=utf-8", ChilkatJSON)
+
+            'Fehler Prüfung.... 
+            If CBool(ChilKatHTTP.LastMethodSuccess <> True) Then
+                'Fehler beim Verbindungsaufbau
+                Fehler = "!Ein Fehler ist aufgetreten beim Versuch die Statistik aus der Yeastar auszulesen " & vbNewLine
+                If INorOUT = YeastarCallQueryEnum.inbound Then
+                    Fehler &= "eingehende Gespräche sollten untersucht werden." & vbNewLine
+                Else
+                    Fehler &= "ausgehende Gespräche sollten untersucht werden." & vbNewLine
+                End If
+                Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
+                If Not IsNothing(resp) Then
+                    Fehler &= "Responseheader: " & resp.Header & vbNewLine
+                    Fehler &= "Response: " & resp.BodyStr & vbNewLine
+                End If
+                Fehler &= "PostHTTP Fehler: " & vbNewLine
+                Fehler &= ChilKatHTTP.LastErrorText
+                GoTo Fehler
+            End If
+
+
+            'Anfrage erfolgreich?
+            If CBool(resp.StatusCode <> 200) Then
+                'Fehler bei der Anfrage
+                Fehler = "!Ein Fehler ist aufgetreten beim Versuch die Statistik aus der Yeastar auszulesen. Der Statuscode ist nicht 200 sondern:" & resp.StatusCode.ToString & vbNewLine
+                If INorOUT = YeastarCallQueryEnum.inbound Then
+                    Fehler &= "eingehende Gespräche sollten untersucht werden." & vbNewLine
+                Else
+                    Fehler &= "ausgehende Gespräche sollten untersucht werden." & vbNewLine
+                End If
+                Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
+                If Not IsNothing(resp) Then
+                    Fehler &= "Responseheader: " & resp.Header & vbNewLine
+                    Fehler &= "Response: " & resp.BodyStr & vbNewLine
+                End If
+                Fehler &= "PostHTTP Fehler: " & vbNewLine
+                Fehler &= ChilKatHTTP.LastErrorText
+                GoTo Fehler
+            End If
+
+            resp.GetBodySb(RueckgabewertJSONAbfragen)
+
+
+            '***Rückgabesturktur in Chilkat Jason Objekt Kopieren.
+
+            ChilkatJSON.Clear()
+            Try
+                ChilkatJSON.LoadSb(RueckgabewertJSONAbfragen)
+            Catch ex As Exception
+                Fehler = "!Es gab einen Fehler beim Versuch die Rückgabedaten: " & RueckgabewertJSONAbfragen.ToString & " beim Auslesen der Statistik in ein JSON Object zu übernehmen." & vbNewLine
+                If INorOUT = YeastarCallQueryEnum.inbound Then
+                    Fehler &= "eingehende Gespräche sollten untersucht werden." & vbNewLine
+                Else
+                    Fehler &= "ausgehende Gespräche sollten untersucht werden." & vbNewLine
+                End If
+
+                Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
                 Fehler &= "Responseheader: " & resp.Header & vbNewLine
                 Fehler &= "Response: " & resp.BodyStr & vbNewLine
-            End If
-            Fehler &= "PostHTTP Fehler: " & vbNewLine
-            Fehler &= ChilKatHTTP.LastErrorText
-            GoTo Fehler
-        End If
+                Fehler &= "PostHTTP Fehler: " & vbNewLine
+                Fehler &= ChilKatHTTP.LastErrorText
+                Fehler &= ex.Message & vbNewLine
+                Fehler &= "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
+                GoTo Fehler
+            End Try
 
+            If CBool(ChilkatJSON.StringOf("status") <> "Success") Then
+                Fehler = "!Es gab einen Fehler beim Versuch die Statistik aus der Telefonanlage auszulesen: " & RueckgabewertJSONAbfragen.ToString & vbNewLine
+                If INorOUT = YeastarCallQueryEnum.inbound Then
+                    Fehler &= "eingehende Gespräche sollten untersucht werden." & vbNewLine
+                Else
+                    Fehler &= "ausgehende Gespräche sollten untersucht werden." & vbNewLine
+                End If
 
-        'Anfrage erfolgreich?
-        If CBool(resp.StatusCode <> 200) Then
-            'Fehler bei der Anfrage
-            Fehler = "!Ein Fehler ist aufgetreten beim Versuch die Statistik aus der Yeastar auszulesen. Der Statuscode ist nicht 200 sondern:" & resp.StatusCode.ToString & vbNewLine
-            If INorOUT = YeastarCallQueryEnum.inbound Then
-                Fehler &= "eingehende Gespräche sollten untersucht werden." & vbNewLine
-            Else
-                Fehler &= "ausgehende Gespräche sollten untersucht werden." & vbNewLine
-            End If
-            Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
-            If Not IsNothing(resp) Then
+                Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
                 Fehler &= "Responseheader: " & resp.Header & vbNewLine
                 Fehler &= "Response: " & resp.BodyStr & vbNewLine
+                Fehler &= "PostHTTP Fehler: " & vbNewLine
+                Fehler &= ChilKatHTTP.LastErrorText
+                Fehler &= "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
+                GoTo Fehler
             End If
-            Fehler &= "PostHTTP Fehler: " & vbNewLine
-            Fehler &= ChilKatHTTP.LastErrorText
-            GoTo Fehler
-        End If
-
-        resp.GetBodySb(RueckgabewertJSONAbfragen)
-
-
-        '***Rückgabesturktur in Chilkat Jason Objekt Kopieren.
-
-        ChilkatJSON.Clear()
-        Try
-            ChilkatJSON.LoadSb(RueckgabewertJSONAbfragen)
-        Catch ex As Exception
-            Fehler = "!Es gab einen Fehler beim Versuch die Rückgabedaten: " & RueckgabewertJSONAbfragen.ToString & " beim Auslesen der Statistik in ein JSON Object zu übernehmen." & vbNewLine
-            If INorOUT = YeastarCallQueryEnum.inbound Then
-                Fehler &= "eingehende Gespräche sollten untersucht werden." & vbNewLine
-            Else
-                Fehler &= "ausgehende Gespräche sollten untersucht werden." & vbNewLine
-            End If
-
-            Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
-            Fehler &= "Responseheader: " & resp.Header & vbNewLine
-            Fehler &= "Response: " & resp.BodyStr & vbNewLine
-            Fehler &= "PostHTTP Fehler: " & vbNewLine
-            Fehler &= ChilKatHTTP.LastErrorText
-            Fehler &= ex.Message & vbNewLine
-            Fehler &= "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
-            GoTo Fehler
-        End Try
-
-        If CBool(ChilkatJSON.StringOf("status") <> "Success") Then
-            Fehler = "!Es gab einen Fehler beim Versuch die Statistik aus der Telefonanlage auszulesen: " & RueckgabewertJSONAbfragen.ToString & vbNewLine
-            If INorOUT = YeastarCallQueryEnum.inbound Then
-                Fehler &= "eingehende Gespräche sollten untersucht werden." & vbNewLine
-            Else
-                Fehler &= "ausgehende Gespräche sollten untersucht werden." & vbNewLine
-            End If
-
-            Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
-            Fehler &= "Responseheader: " & resp.Header & vbNewLine
-            Fehler &= "Response: " & resp.BodyStr & vbNewLine
-            Fehler &= "PostHTTP Fehler: " & vbNewLine
-            Fehler &= ChilKatHTTP.LastErrorText
-            Fehler &= "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
-            GoTo Fehler
-        End If
+        End SyncLock
 
         Return ""
         Exit Function
@@ -733,7 +710,6 @@ Fehler:
     ''' 
     Public Function YeastarAPI_CDR_Download(ByVal Zieldateiname As String) As String
         Dim RueckgabewertJSONAbfragen As New Chilkat.StringBuilder
-        Dim UM1 As Integer
         Dim Fehler As String
         Dim ErneuterVersuch As Integer = 0 '<---die Yeastar hat so eine komische Idee....wenn man einen Downloadlink zu spät abruft bekommt man keinen Download Link zurück, sondern nur ein Token.....
         'also hol ich mir einen neuen Downloadlink....
@@ -765,149 +741,136 @@ Anfang:
 
         '**Json erstellen lassen
 
-        ChilkatJSON.Clear()
-        ' Asks for all numbers from a fixed early start up to 23:59:59 of the current local day,
-        ' so each download covers the whole record history up to today.
-        ChilkatJSON.UpdateString("number", "all")
-        ChilkatJSON.UpdateString("starttime", "2000-01-01 00:00:00")
-        ChilkatJSON.UpdateString("endtime", Format(Now(), "yyyy-MM-dd") & " 23:59:59")
+        SyncLock ChilkatSperre
+            ChilkatJSON.Clear()
+            ' Asks for all numbers from a fixed early start up to 23:59:59 of the current local day,
+            ' so each download covers the whole record history up to today.
+            ChilkatJSON.UpdateString("number", "all")
+            ChilkatJSON.UpdateString("starttime", "2000-01-01 00:00:00")
+            ChilkatJSON.UpdateString("endtime", Format(Now(), "yyyy-MM-dd") & " 23:59:59")
 
 
-        '*je nach dem wie lange der letze Zugriff her ist eine Pause einbauen
-        For UM1 = 0 To 499
-            If Not ChilkatHTTP_Execute Then Exit For
-            System.Threading.Thread.Sleep(UM1)
-        Next
+            Dim Abfrageadresse As String = Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & "/api/v2.0.0/cdr/get_random"
+            Dim resp As HttpResponse = ChilKatHTTP.PostJson3(Abfrageadresse & "?token=" & YeastarToken, "application/json;charset=utf-8", ChilkatJSON)
 
-        'setzt die Sperre auf 'in Zugriff'
-        ChilkatHTTP_Execute = True
-        Dim Abfrageadresse As String = Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & "/api/v2.0.0/cdr/get_random"
-        Dim resp As HttpResponse = ChilKatHTTP.PostJson3(Abfrageadresse & "?token=" & YeastarToken, "application/json;charset=utf-8", ChilkatJSON)
-        ChilkatHTTP_Execute = False 'aktuell nicht in Zugriff
-
-        If Not IsNothing(resp) Then
-            GoTo Negativer_Abstand
-        Else
-            ' A missing response object counts as a failed attempt. Below four counted failures,
-            ' the shared client is disposed and replaced, and everything from Anfang runs again,
-            ' including the token check. At most four get_random requests are sent before the
-            ' checks below handle the last one.
-            ErneuterVersuch += 1
-            If CBool(ErneuterVersuch < 4) Then
-                ChilKatHTTP.Dispose()
-                ' The new instance goes into the same shared ChilKatHTTP field, so every later
-                ' request uses it. Settings made on the disposed instance are not carried over.
-                ChilKatHTTP = New Chilkat.Http
-                GoTo Anfang
+            If Not IsNothing(resp) Then
+                GoTo Negativer_Abstand
+            Else
+                ' A missing response object counts as a failed attempt. Below four counted failures,
+                ' the shared client is disposed and replaced, and everything from Anfang runs again,
+                ' including the token check. At most four get_random requests are sent before the
+                ' checks below handle the last one.
+                ErneuterVersuch += 1
+                If CBool(ErneuterVersuch < 4) Then
+                    ChilKatHTTP.Dispose()
+                    ' The new instance goes into the same shared ChilKatHTTP field, so every later
+                    ' request uses it. Settings made on the disposed instance are not carried over.
+                    ChilKatHTTP = New Chilkat.Http
+                    GoTo Anfang
+                End If
+                GoTo Negativer_Abstand
             End If
-            GoTo Negativer_Abstand
-        End If
 
 ' Both paths meet here. After four missing responses, the checks below report the last attempt.
 Negativer_Abstand:
 
-        'Fehler Prüfung.... 
-        If CBool(ChilKatHTTP.LastMethodSuccess <> True) Then
-            'Fehler beim Verbindungsaufbau
-            Fehler = "!Ein Fehler ist aufgetreten beim Versuch einen CDR Downloadlink aus der Yeastar zu bekommen " & vbNewLine
-            Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
-            If Not IsNothing(resp) Then
+            'Fehler Prüfung.... 
+            If CBool(ChilKatHTTP.LastMethodSuccess <> True) Then
+                'Fehler beim Verbindungsaufbau
+                Fehler = "!Ein Fehler ist aufgetreten beim Versuch einen CDR Downloadlink aus der Yeastar zu bekommen " & vbNewLine
+                Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
+                If Not IsNothing(resp) Then
+                    Fehler &= "Responseheader: " & resp.Header & vbNewLine
+                    Fehler &= "Response: " & resp.BodyStr & vbNewLine
+                End If
+                Fehler &= "PostHTTP Fehler: " & vbNewLine
+                Fehler &= ChilKatHTTP.LastErrorText
+                GoTo Fehler
+            End If
+
+
+            'Anfrage erfolgreich?
+            If CBool(resp.StatusCode <> 200) Then
+                'Fehler bei der Anfrage
+                Fehler = "!Ein Fehler ist aufgetreten beim Versuch einen CDR Downloadlink aus der Yeastar zu bekommen. Der Statuscode ist nicht 200 sondern:" & resp.StatusCode.ToString & vbNewLine
+
+                Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
+                If Not IsNothing(resp) Then
+                    Fehler &= "Responseheader: " & resp.Header & vbNewLine
+                    Fehler &= "Response: " & resp.BodyStr & vbNewLine
+                End If
+                Fehler &= "PostHTTP Fehler: " & vbNewLine
+                Fehler &= ChilKatHTTP.LastErrorText
+                GoTo Fehler
+            End If
+
+            resp.GetBodySb(RueckgabewertJSONAbfragen)
+
+
+            '***Rückgabesturktur in Chilkat Jason Objekt Kopieren.
+
+            ChilkatJSON.Clear()
+            Try
+                ChilkatJSON.LoadSb(RueckgabewertJSONAbfragen)
+            Catch ex As Exception
+                Fehler = "!Es gab einen Fehler beim Versuch die Rückgabedaten: " & RueckgabewertJSONAbfragen.ToString & " beim Auslesen eines CDR Downloadlinks in ein JSON Object zu übernehmen." & vbNewLine
+
+
+                Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
                 Fehler &= "Responseheader: " & resp.Header & vbNewLine
                 Fehler &= "Response: " & resp.BodyStr & vbNewLine
-            End If
-            Fehler &= "PostHTTP Fehler: " & vbNewLine
-            Fehler &= ChilKatHTTP.LastErrorText
-            GoTo Fehler
-        End If
+                Fehler &= "PostHTTP Fehler: " & vbNewLine
+                Fehler &= ChilKatHTTP.LastErrorText
+                Fehler &= ex.Message & vbNewLine
+                Fehler &= "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
+                GoTo Fehler
+            End Try
 
+            If CBool(ChilkatJSON.StringOf("status") <> "Success") Then
+                Fehler = "!Es gab einen Fehler beim Versuch einen CDR Downloadlink  auszulesen: " & RueckgabewertJSONAbfragen.ToString & vbNewLine
 
-        'Anfrage erfolgreich?
-        If CBool(resp.StatusCode <> 200) Then
-            'Fehler bei der Anfrage
-            Fehler = "!Ein Fehler ist aufgetreten beim Versuch einen CDR Downloadlink aus der Yeastar zu bekommen. Der Statuscode ist nicht 200 sondern:" & resp.StatusCode.ToString & vbNewLine
-
-            Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
-            If Not IsNothing(resp) Then
+                Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
                 Fehler &= "Responseheader: " & resp.Header & vbNewLine
                 Fehler &= "Response: " & resp.BodyStr & vbNewLine
+                Fehler &= "PostHTTP Fehler: " & vbNewLine
+                Fehler &= ChilKatHTTP.LastErrorText
+                Fehler &= "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
+                GoTo Fehler
             End If
-            Fehler &= "PostHTTP Fehler: " & vbNewLine
-            Fehler &= ChilKatHTTP.LastErrorText
-            GoTo Fehler
-        End If
 
-        resp.GetBodySb(RueckgabewertJSONAbfragen)
+            ' The download link is built from the values the system returned together with the random
+            ' string, not from the values that were sent.
+            aktuellenNumer = ChilkatJSON.StringOf("number")
+            aktuellenStarttime = ChilkatJSON.StringOf("starttime")
+            aktuellenEndtime = ChilkatJSON.StringOf("endtime")
+            aktuellenRandom = ChilkatJSON.StringOf("random")
 
+            ' The times contain a space between date and time, which is encoded as %20 for the query
+            ' string. For example, "yyyy-MM-dd HH:mm:ss" becomes "yyyy-MM-dd%20HH:mm:ss". No other
+            ' character is encoded.
+            If CBool(aktuellenStarttime.Contains(" ")) Then aktuellenStarttime = aktuellenStarttime.Replace(" ", "%20")
+            If CBool(aktuellenEndtime.Contains(" ")) Then aktuellenEndtime = aktuellenEndtime.Replace(" ", "%20")
 
-        '***Rückgabesturktur in Chilkat Jason Objekt Kopieren.
+            'Neueste Informationen zum Herunterladen von der Telefonanlage CDR Datei abrufen
+            '/api/v2.0.0/cdr/download?number=all&starttime=2021-06-01%2011:08:20&endtime=2021-06-24%2011:08:20&token=<token>&random=<random>
 
-        ChilkatJSON.Clear()
-        Try
-            ChilkatJSON.LoadSb(RueckgabewertJSONAbfragen)
-        Catch ex As Exception
-            Fehler = "!Es gab einen Fehler beim Versuch die Rückgabedaten: " & RueckgabewertJSONAbfragen.ToString & " beim Auslesen eines CDR Downloadlinks in ein JSON Object zu übernehmen." & vbNewLine
+            Dim Downloadadresse As String = Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & "/api/v2.0.0/cdr/download?number=" & aktuellenNumer & "&starttime=" & aktuellenStarttime & "&endtime=" & aktuellenEndtime
+            Dim Downloadlink As String = Downloadadresse & "&token=" & YeastarToken & "&random=" & aktuellenRandom
+            '***Datei laden
+            ' Download writes the response to Zieldateiname, and the Boolean only reports whether it
+            ' succeeded.
+            Dim Token_von_YeastarDatei As Boolean = ChilKatHTTP.Download(Downloadlink, Zieldateiname)
 
-
-            Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
-            Fehler &= "Responseheader: " & resp.Header & vbNewLine
-            Fehler &= "Response: " & resp.BodyStr & vbNewLine
-            Fehler &= "PostHTTP Fehler: " & vbNewLine
-            Fehler &= ChilKatHTTP.LastErrorText
-            Fehler &= ex.Message & vbNewLine
-            Fehler &= "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
-            GoTo Fehler
-        End Try
-
-        If CBool(ChilkatJSON.StringOf("status") <> "Success") Then
-            Fehler = "!Es gab einen Fehler beim Versuch einen CDR Downloadlink  auszulesen: " & RueckgabewertJSONAbfragen.ToString & vbNewLine
-
-            Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
-            Fehler &= "Responseheader: " & resp.Header & vbNewLine
-            Fehler &= "Response: " & resp.BodyStr & vbNewLine
-            Fehler &= "PostHTTP Fehler: " & vbNewLine
-            Fehler &= ChilKatHTTP.LastErrorText
-            Fehler &= "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
-            GoTo Fehler
-        End If
-
-        ' The download link is built from the values the system returned together with the random
-        ' string, not from the values that were sent.
-        aktuellenNumer = ChilkatJSON.StringOf("number")
-        aktuellenStarttime = ChilkatJSON.StringOf("starttime")
-        aktuellenEndtime = ChilkatJSON.StringOf("endtime")
-        aktuellenRandom = ChilkatJSON.StringOf("random")
-
-        ' The times contain a space between date and time, which is encoded as %20 for the query
-        ' string. For example, "yyyy-MM-dd HH:mm:ss" becomes "yyyy-MM-dd%20HH:mm:ss". No other
-        ' character is encoded.
-        If CBool(aktuellenStarttime.Contains(" ")) Then aktuellenStarttime = aktuellenStarttime.Replace(" ", "%20")
-        If CBool(aktuellenEndtime.Contains(" ")) Then aktuellenEndtime = aktuellenEndtime.Replace(" ", "%20")
-
-        'Neueste Informationen zum Herunterladen von der Telefonanlage CDR Datei abrufen
-        '/api/v2.0.0/cdr/download?number=all&starttime=2021-06-01%2011:08:20&endtime=2021-06-24%2011:08:20&token=<token>&random=<random>
-
-        Dim Downloadadresse As String = Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & "/api/v2.0.0/cdr/download?number=" & aktuellenNumer & "&starttime=" & aktuellenStarttime & "&endtime=" & aktuellenEndtime
-        Dim Downloadlink As String = Downloadadresse & "&token=" & YeastarToken & "&random=" & aktuellenRandom
-        For UM1 = 0 To 499
-            If Not ChilkatHTTP_Execute Then Exit For
-            System.Threading.Thread.Sleep(UM1)
-        Next
-        '***Datei laden
-        ChilkatHTTP_Execute = True
-        ' Download writes the response to Zieldateiname, and the Boolean only reports whether it
-        ' succeeded.
-        Dim Token_von_YeastarDatei As Boolean = ChilKatHTTP.Download(Downloadlink, Zieldateiname)
-        ChilkatHTTP_Execute = False
-
-        '**Fehlerauswertung
-        If Not Token_von_YeastarDatei Then
-            Fehler = "!Es gab einen Fehler beim Versuch die CDR Datei zu laden" & vbNewLine
-            Fehler &= "Adresse: " & Downloadadresse & vbNewLine
-            Fehler &= ChilKatHTTP.LastErrorText
-            GoTo Fehler
-        Else
-            Return ""
-        End If
+            '**Fehlerauswertung
+            If Not Token_von_YeastarDatei Then
+                Fehler = "!Es gab einen Fehler beim Versuch die CDR Datei zu laden" & vbNewLine
+                Fehler &= "Adresse: " & Downloadadresse & vbNewLine
+                Fehler &= ChilKatHTTP.LastErrorText
+                GoTo Fehler
+            Else
+                Return ""
+            End If
+        End SyncLock
 
 Fehler:
         Protokoll.WriteErrorEntry(Fehler)

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Each function logs in through YeastarAPI_GetToken, posts one JSON request and returns "" on
-''' success or the error text on failure. In this module the ChilkatHTTP_Execute flag is the only
-''' guard around the shared ChilKatHTTP and ChilkatJSON objects.
+''' success or the error text on failure. The shared ChilKatHTTP and ChilkatJSON objects are held
+''' through ChilkatSperre from building the request until the answer has been read.
 ''' </summary>
 Module MdlYeastarAPI_Contacts
     ''' <summary>
@@ -38,7 +38,6 @@ Module MdlYeastarAPI_Contacts
     ''' </remarks>
     Public Function YeastarAPI_Contact_Add(ByVal YeastarKontakt As YeastarAPIContacts_Struktur) As String
 
-        Dim S_Versuche As Integer ' Helferzähler für die Sleeps       
         Dim S_Fehlermeldung As String '  Rückgabe des Funktions, enthält im Fehlerfall den Fehlertext           
         Dim SB1 As New Chilkat.StringBuilder ' Stringbuilder zum empfang der HTTP Response
         Dim hResponse As Chilkat.HttpResponse ' HTTP Response zum Empfang der Antowrt vom Web
@@ -59,133 +58,120 @@ Module MdlYeastarAPI_Contacts
             GoTo Fehler
         End If
 
-        ' ===> Das Chilkat-Objekt mit den Daten zum Versand füllen
-        ChilkatJSON.Clear()
-        ChilkatJSON.UpdateString("lastname", StringNOTDBNull(YeastarKontakt.lastname, "").Trim)
-        ChilkatJSON.UpdateString("firstname", StringNOTDBNull(YeastarKontakt.firstname, "").Trim)
-        ' Optional fields are sent only when not empty. VB string comparison treats Nothing as "",
-        ' so unset fields are left out as well. Trim runs after this test, so a value of only
-        ' spaces is still sent. lastname and firstname are sent in every case, even when empty.
-        If YeastarKontakt.company <> "" Then ChilkatJSON.UpdateString("company", StringNOTDBNull(YeastarKontakt.company, "").Trim)
-        If YeastarKontakt.email <> "" Then ChilkatJSON.UpdateString("email", StringNOTDBNull(YeastarKontakt.email, "").Trim)
-        If YeastarKontakt.zipcode <> "" Then ChilkatJSON.UpdateString("zipcode", StringNOTDBNull(YeastarKontakt.zipcode, "").Trim)
-        If YeastarKontakt.street <> "" Then ChilkatJSON.UpdateString("street", StringNOTDBNull(YeastarKontakt.street, "").Trim)
-        If YeastarKontakt.city <> "" Then ChilkatJSON.UpdateString("city", StringNOTDBNull(YeastarKontakt.city, "").Trim)
-        If YeastarKontakt.state <> "" Then ChilkatJSON.UpdateString("state", StringNOTDBNull(YeastarKontakt.state, "").Trim)
-        If YeastarKontakt.country <> "" Then ChilkatJSON.UpdateString("country", StringNOTDBNull(YeastarKontakt.country, "").Trim)
-        If YeastarKontakt.businessnum <> "" Then ChilkatJSON.UpdateString("businessnum", StringNOTDBNull(YeastarKontakt.businessnum, "").Trim)
-        If YeastarKontakt.businessnum2 <> "" Then ChilkatJSON.UpdateString("businessnum2", StringNOTDBNull(YeastarKontakt.businessnum2, "").Trim)
-        If YeastarKontakt.mobile <> "" Then ChilkatJSON.UpdateString("mobile", StringNOTDBNull(YeastarKontakt.mobile, "").Trim)
-        If YeastarKontakt.mobile2 <> "" Then ChilkatJSON.UpdateString("mobile2", StringNOTDBNull(YeastarKontakt.mobile2, "").Trim)
-        If YeastarKontakt.homenum <> "" Then ChilkatJSON.UpdateString("homenum", StringNOTDBNull(YeastarKontakt.homenum, "").Trim)
-        If YeastarKontakt.homenum2 <> "" Then ChilkatJSON.UpdateString("homenum2", StringNOTDBNull(YeastarKontakt.homenum2, "").Trim)
-        If YeastarKontakt.businessfax <> "" Then ChilkatJSON.UpdateString("businessfax", StringNOTDBNull(YeastarKontakt.businessfax, "").Trim)
-        If YeastarKontakt.homefax <> "" Then ChilkatJSON.UpdateString("homefax", StringNOTDBNull(YeastarKontakt.homefax, "").Trim)
-        If YeastarKontakt.othernum <> "" Then ChilkatJSON.UpdateString("othernum", StringNOTDBNull(YeastarKontakt.othernum, "").Trim)
+        SyncLock ChilkatSperre
+            ' ===> Das Chilkat-Objekt mit den Daten zum Versand füllen
+            ChilkatJSON.Clear()
+            ChilkatJSON.UpdateString("lastname", StringNOTDBNull(YeastarKontakt.lastname, "").Trim)
+            ChilkatJSON.UpdateString("firstname", StringNOTDBNull(YeastarKontakt.firstname, "").Trim)
+            ' Optional fields are sent only when not empty. VB string comparison treats Nothing as "",
+            ' so unset fields are left out as well. Trim runs after this test, so a value of only
+            ' spaces is still sent. lastname and firstname are sent in every case, even when empty.
+            If YeastarKontakt.company <> "" Then ChilkatJSON.UpdateString("company", StringNOTDBNull(YeastarKontakt.company, "").Trim)
+            If YeastarKontakt.email <> "" Then ChilkatJSON.UpdateString("email", StringNOTDBNull(YeastarKontakt.email, "").Trim)
+            If YeastarKontakt.zipcode <> "" Then ChilkatJSON.UpdateString("zipcode", StringNOTDBNull(YeastarKontakt.zipcode, "").Trim)
+            If YeastarKontakt.street <> "" Then ChilkatJSON.UpdateString("street", StringNOTDBNull(YeastarKontakt.street, "").Trim)
+            If YeastarKontakt.city <> "" Then ChilkatJSON.UpdateString("city", StringNOTDBNull(YeastarKontakt.city, "").Trim)
+            If YeastarKontakt.state <> "" Then ChilkatJSON.UpdateString("state", StringNOTDBNull(YeastarKontakt.state, "").Trim)
+            If YeastarKontakt.country <> "" Then ChilkatJSON.UpdateString("country", StringNOTDBNull(YeastarKontakt.country, "").Trim)
+            If YeastarKontakt.businessnum <> "" Then ChilkatJSON.UpdateString("businessnum", StringNOTDBNull(YeastarKontakt.businessnum, "").Trim)
+            If YeastarKontakt.businessnum2 <> "" Then ChilkatJSON.UpdateString("businessnum2", StringNOTDBNull(YeastarKontakt.businessnum2, "").Trim)
+            If YeastarKontakt.mobile <> "" Then ChilkatJSON.UpdateString("mobile", StringNOTDBNull(YeastarKontakt.mobile, "").Trim)
+            If YeastarKontakt.mobile2 <> "" Then ChilkatJSON.UpdateString("mobile2", StringNOTDBNull(YeastarKontakt.mobile2, "").Trim)
+            If YeastarKontakt.homenum <> "" Then ChilkatJSON.UpdateString("homenum", StringNOTDBNull(YeastarKontakt.homenum, "").Trim)
+            If YeastarKontakt.homenum2 <> "" Then ChilkatJSON.UpdateString("homenum2", StringNOTDBNull(YeastarKontakt.homenum2, "").Trim)
+            If YeastarKontakt.businessfax <> "" Then ChilkatJSON.UpdateString("businessfax", StringNOTDBNull(YeastarKontakt.businessfax, "").Trim)
+            If YeastarKontakt.homefax <> "" Then ChilkatJSON.UpdateString("homefax", StringNOTDBNull(YeastarKontakt.homefax, "").Trim)
+            If YeastarKontakt.othernum <> "" Then ChilkatJSON.UpdateString("othernum", StringNOTDBNull(YeastarKontakt.othernum, "").Trim)
 
-        ' ===> Dann das JSON Objekt für den Post Befehl übergeben
-        S_Versuche = 0
-        ' ChilkatHTTP_Execute marks a request in progress on the shared ChilKatHTTP and
-        ' ChilkatJSON objects, so this loop waits for it to clear. Each round sleeps S_Versuche
-        ' milliseconds, so the waits grow 0, 1, 2 … 499 ms. The worst case is 0+1+…+499 = 124,750
-        ' ms, about two minutes. After 500 rounds the loop ends and the request is sent even if
-        ' the flag is still set.
-        Do While ChilkatHTTP_Execute And S_Versuche < 500
-            Threading.Thread.Sleep(S_Versuche)
-            S_Versuche += 1
-        Loop
-        ' Claims the shared objects for this call. The flag has to be reset right after PostJson3
-        ' returns, or every later call in the module waits the full two minutes before sending.
-        ChilkatHTTP_Execute = True
-        ' The token is carried in the query string. Yeastaradresse must not end with a slash or a
-        ' port, since ":" and YeastarPort are appended directly.
-        Adresse = Yeastaradresse & ":" & YeastarPort & "/api/v2.0.0/companycontacts/add?token=" & YeastarToken
-        hResponse = ChilKatHTTP.PostJson3(Adresse, "application/json;charset=utf-8", ChilkatJSON)
-        ' The logged address leaves out the query string, so the token does not reach the log.
-        Protokoll.WriteEntry("Webaufruf: " & Yeastaradresse & ":" & YeastarPort & "/api/v2.0.0/companycontacts/add", 10)
-        Protokoll.WriteEntry("JSON:" & ChilkatJSON.Emit, 10)
-        ' Released right after the call. Evaluation goes on with the local hResponse.
-        ChilkatHTTP_Execute = False
+            ' ===> Dann das JSON Objekt für den Post Befehl übergeben
+            ' The token is carried in the query string. Yeastaradresse must not end with a slash or a
+            ' port, since ":" and YeastarPort are appended directly.
+            Adresse = Yeastaradresse & ":" & YeastarPort & "/api/v2.0.0/companycontacts/add?token=" & YeastarToken
+            hResponse = ChilKatHTTP.PostJson3(Adresse, "application/json;charset=utf-8", ChilkatJSON)
+            ' The logged address leaves out the query string, so the token does not reach the log.
+            Protokoll.WriteEntry("Webaufruf: " & Yeastaradresse & ":" & YeastarPort & "/api/v2.0.0/companycontacts/add", 10)
+            Protokoll.WriteEntry("JSON:" & ChilkatJSON.Emit, 10)
 
-        ' ===> Test ob beim Versand an die Gegenstelle was nicht passt.
-        If ChilKatHTTP.LastMethodSuccess = False Then
-            ' Bei einem Fehler wird immer der Statuscode 400 verwendet ansonsten ist rückstatus 200 und alles ok!
-            S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch einen Firmenkontakt in der Telefonanlage anzulegen: " & vbNewLine
-            ' When the request itself fails there may be no response object. In that case only the
-            ' address and the Chilkat error text are available, because every field check below
-            ' reads BodyStr from the response.
-            If IsNothing(hResponse) Then
-                S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
-                S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
-                S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
-            ElseIf hResponse.BodyStr.Contains("email") Then
-                S_Fehlermeldung = S_Fehlermeldung & "falsche Mailadresse: *" & YeastarKontakt.email & "*" & vbNewLine
-            Else
-                ' The checks run in a fixed order and the first hit wins, so only one field is
-                ' ever reported. businessnum2 must be tested before businessnum, homenum2 before
-                ' homenum and mobile2 before mobile. The shorter name is contained in the longer
-                ' one and would otherwise claim the message.
-                If hResponse.BodyStr.Contains("businessnum2") Then
-                    S_Fehlermeldung = S_Fehlermeldung & "falsche businessnum2 Telefonnummer: " & YeastarKontakt.businessnum2 & vbNewLine
+            ' ===> Test ob beim Versand an die Gegenstelle was nicht passt.
+            If ChilKatHTTP.LastMethodSuccess = False Then
+                ' Bei einem Fehler wird immer der Statuscode 400 verwendet ansonsten ist rückstatus 200 und alles ok!
+                S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch einen Firmenkontakt in der Telefonanlage anzulegen: " & vbNewLine
+                ' When the request itself fails there may be no response object. In that case only the
+                ' address and the Chilkat error text are available, because every field check below
+                ' reads BodyStr from the response.
+                If IsNothing(hResponse) Then
+                    S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
+                    S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
+                    S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
+                ElseIf hResponse.BodyStr.Contains("email") Then
+                    S_Fehlermeldung = S_Fehlermeldung & "falsche Mailadresse: *" & YeastarKontakt.email & "*" & vbNewLine
                 Else
-                    If hResponse.BodyStr.Contains("businessnum") Then
-                        S_Fehlermeldung = S_Fehlermeldung & "falsche businessnum Telefonnummer: " & YeastarKontakt.businessnum & vbNewLine
+                    ' The checks run in a fixed order and the first hit wins, so only one field is
+                    ' ever reported. businessnum2 must be tested before businessnum, homenum2 before
+                    ' homenum and mobile2 before mobile. The shorter name is contained in the longer
+                    ' one and would otherwise claim the message.
+                    If hResponse.BodyStr.Contains("businessnum2") Then
+                        S_Fehlermeldung = S_Fehlermeldung & "falsche businessnum2 Telefonnummer: " & YeastarKontakt.businessnum2 & vbNewLine
                     Else
-                        If hResponse.BodyStr.Contains("businessfax") Then
-                            S_Fehlermeldung = S_Fehlermeldung & "falsche businessfax Telefonnummer: " & YeastarKontakt.businessfax & vbNewLine
+                        If hResponse.BodyStr.Contains("businessnum") Then
+                            S_Fehlermeldung = S_Fehlermeldung & "falsche businessnum Telefonnummer: " & YeastarKontakt.businessnum & vbNewLine
                         Else
-                            If hResponse.BodyStr.Contains("city") Then
-                                S_Fehlermeldung = S_Fehlermeldung & "falsche city: " & YeastarKontakt.city & vbNewLine
+                            If hResponse.BodyStr.Contains("businessfax") Then
+                                S_Fehlermeldung = S_Fehlermeldung & "falsche businessfax Telefonnummer: " & YeastarKontakt.businessfax & vbNewLine
                             Else
-                                If hResponse.BodyStr.Contains("company") Then
-                                    S_Fehlermeldung = S_Fehlermeldung & "falsche company: " & YeastarKontakt.company & vbNewLine
+                                If hResponse.BodyStr.Contains("city") Then
+                                    S_Fehlermeldung = S_Fehlermeldung & "falsche city: " & YeastarKontakt.city & vbNewLine
                                 Else
-                                    If hResponse.BodyStr.Contains("country") Then
-                                        S_Fehlermeldung = S_Fehlermeldung & "falsches country: " & YeastarKontakt.country & vbNewLine
+                                    If hResponse.BodyStr.Contains("company") Then
+                                        S_Fehlermeldung = S_Fehlermeldung & "falsche company: " & YeastarKontakt.company & vbNewLine
                                     Else
-                                        If hResponse.BodyStr.Contains("firstname") Then
-                                            S_Fehlermeldung = S_Fehlermeldung & "falscher Vorname: " & YeastarKontakt.firstname & vbNewLine
+                                        If hResponse.BodyStr.Contains("country") Then
+                                            S_Fehlermeldung = S_Fehlermeldung & "falsches country: " & YeastarKontakt.country & vbNewLine
                                         Else
-                                            If hResponse.BodyStr.Contains("homefax") Then
-                                                S_Fehlermeldung = S_Fehlermeldung & "falsche homefax Nummer: " & YeastarKontakt.homefax & vbNewLine
+                                            If hResponse.BodyStr.Contains("firstname") Then
+                                                S_Fehlermeldung = S_Fehlermeldung & "falscher Vorname: " & YeastarKontakt.firstname & vbNewLine
                                             Else
-                                                If hResponse.BodyStr.Contains("homenum2") Then
-                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche homenum2 Nummer: " & YeastarKontakt.homenum2 & vbNewLine
+                                                If hResponse.BodyStr.Contains("homefax") Then
+                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche homefax Nummer: " & YeastarKontakt.homefax & vbNewLine
                                                 Else
-                                                    If hResponse.BodyStr.Contains("homenum") Then
-                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche homenum Nummer: " & YeastarKontakt.homenum & vbNewLine
+                                                    If hResponse.BodyStr.Contains("homenum2") Then
+                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche homenum2 Nummer: " & YeastarKontakt.homenum2 & vbNewLine
                                                     Else
-                                                        If hResponse.BodyStr.Contains("lastname") Then
-                                                            S_Fehlermeldung = S_Fehlermeldung & "falscher Nachname: " & YeastarKontakt.lastname & vbNewLine
+                                                        If hResponse.BodyStr.Contains("homenum") Then
+                                                            S_Fehlermeldung = S_Fehlermeldung & "falsche homenum Nummer: " & YeastarKontakt.homenum & vbNewLine
                                                         Else
-                                                            If hResponse.BodyStr.Contains("mobile2") Then
-                                                                S_Fehlermeldung = S_Fehlermeldung & "falsche mobile2 Nummer: " & YeastarKontakt.mobile2 & vbNewLine
+                                                            If hResponse.BodyStr.Contains("lastname") Then
+                                                                S_Fehlermeldung = S_Fehlermeldung & "falscher Nachname: " & YeastarKontakt.lastname & vbNewLine
                                                             Else
-                                                                If hResponse.BodyStr.Contains("mobile") Then
-                                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche mobile Nummer: " & YeastarKontakt.mobile & vbNewLine
+                                                                If hResponse.BodyStr.Contains("mobile2") Then
+                                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche mobile2 Nummer: " & YeastarKontakt.mobile2 & vbNewLine
                                                                 Else
-                                                                    If hResponse.BodyStr.Contains("othernum") Then
-                                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche othernum Nummer: " & YeastarKontakt.othernum & vbNewLine
+                                                                    If hResponse.BodyStr.Contains("mobile") Then
+                                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche mobile Nummer: " & YeastarKontakt.mobile & vbNewLine
                                                                     Else
-                                                                        If hResponse.BodyStr.Contains("state") Then
-                                                                            S_Fehlermeldung = S_Fehlermeldung & "falscher state: " & YeastarKontakt.state & vbNewLine
+                                                                        If hResponse.BodyStr.Contains("othernum") Then
+                                                                            S_Fehlermeldung = S_Fehlermeldung & "falsche othernum Nummer: " & YeastarKontakt.othernum & vbNewLine
                                                                         Else
-                                                                            If hResponse.BodyStr.Contains("street") Then
-                                                                                S_Fehlermeldung = S_Fehlermeldung & "falsche Strasse: " & YeastarKontakt.street & vbNewLine
+                                                                            If hResponse.BodyStr.Contains("state") Then
+                                                                                S_Fehlermeldung = S_Fehlermeldung & "falscher state: " & YeastarKontakt.state & vbNewLine
                                                                             Else
-                                                                                If hResponse.BodyStr.Contains("zipcode") Then
-                                                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche PLZ: " & YeastarKontakt.zipcode & vbNewLine
+                                                                                If hResponse.BodyStr.Contains("street") Then
+                                                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche Strasse: " & YeastarKontakt.street & vbNewLine
                                                                                 Else
-                                                                                    ' No field name was found in the body, so the full
-                                                                                    ' address, the response and the transport error are
-                                                                                    ' reported instead.
-                                                                                    S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
-                                                                                    If IsNothing(hResponse) = False Then
-                                                                                        S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
-                                                                                        S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
+                                                                                    If hResponse.BodyStr.Contains("zipcode") Then
+                                                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche PLZ: " & YeastarKontakt.zipcode & vbNewLine
+                                                                                    Else
+                                                                                        ' No field name was found in the body, so the full
+                                                                                        ' address, the response and the transport error are
+                                                                                        ' reported instead.
+                                                                                        S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
+                                                                                        If IsNothing(hResponse) = False Then
+                                                                                            S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
+                                                                                            S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
+                                                                                        End If
+                                                                                        S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
+                                                                                        S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
                                                                                     End If
-                                                                                    S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
-                                                                                    S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
                                                                                 End If
                                                                             End If
                                                                         End If
@@ -203,80 +189,80 @@ Module MdlYeastarAPI_Contacts
                         End If
                     End If
                 End If
+
+                GoTo Fehler
             End If
+            ' Logged at level 10 together with the status code, before the status is checked.
+            Protokoll.WriteEntry("LastMethodSuccess beim Absenden des API Befehls hat keine Fehler gebracht. Der Statuscode ist: " & hResponse.StatusCode.ToString, 10)
 
-            GoTo Fehler
-        End If
-        ' Logged at level 10 together with the status code, before the status is checked.
-        Protokoll.WriteEntry("LastMethodSuccess beim Absenden des API Befehls hat keine Fehler gebracht. Der Statuscode ist: " & hResponse.StatusCode.ToString, 10)
-
-        ' ==> Statust prüfen
-        If hResponse.StatusCode = 200 = False Then
-            ' Bei einem Fehler wird immer der Statuscode 400 verwendet ansonsten ist rückstatus 200 und alles ok!
-            S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch einen Firmenkontakt in der Telefonanlage anzulegen. Der Statuscode ist nicht 200 sondern:" & hResponse.StatusCode.ToString & vbNewLine
-            ' These are the same field checks as for a failed request, in the same order.
-            ' hResponse is set here, because the status code was already read from it above.
-            If hResponse.BodyStr.Contains("email") Then
-                S_Fehlermeldung = S_Fehlermeldung & "falsche Mailadresse: *" & YeastarKontakt.email & "*" & vbNewLine
-            Else
-                If hResponse.BodyStr.Contains("businessnum2") Then
-                    S_Fehlermeldung = S_Fehlermeldung & "falsche businessnum2 Telefonnummer: " & YeastarKontakt.businessnum2 & vbNewLine
+            ' ==> Statust prüfen
+            If hResponse.StatusCode = 200 = False Then
+                ' Bei einem Fehler wird immer der Statuscode 400 verwendet ansonsten ist rückstatus 200 und alles ok!
+                S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch einen Firmenkontakt in der Telefonanlage anzulegen. Der Statuscode ist nicht 200 sondern:" & hResponse.StatusCode.ToString & vbNewLine
+                ' These are the same field checks as for a failed request, in the same order.
+                ' hResponse is set here, because the status code was already read from it above.
+                If hResponse.BodyStr.Contains("email") Then
+                    S_Fehlermeldung = S_Fehlermeldung & "falsche Mailadresse: *" & YeastarKontakt.email & "*" & vbNewLine
                 Else
-                    If hResponse.BodyStr.Contains("businessnum") Then
-                        S_Fehlermeldung = S_Fehlermeldung & "falsche businessnum Telefonnummer: " & YeastarKontakt.businessnum & vbNewLine
+                    If hResponse.BodyStr.Contains("businessnum2") Then
+                        S_Fehlermeldung = S_Fehlermeldung & "falsche businessnum2 Telefonnummer: " & YeastarKontakt.businessnum2 & vbNewLine
                     Else
-                        If hResponse.BodyStr.Contains("businessfax") Then
-                            S_Fehlermeldung = S_Fehlermeldung & "falsche businessfax Telefonnummer: " & YeastarKontakt.businessfax & vbNewLine
+                        If hResponse.BodyStr.Contains("businessnum") Then
+                            S_Fehlermeldung = S_Fehlermeldung & "falsche businessnum Telefonnummer: " & YeastarKontakt.businessnum & vbNewLine
                         Else
-                            If hResponse.BodyStr.Contains("city") Then
-                                S_Fehlermeldung = S_Fehlermeldung & "falsche city: " & YeastarKontakt.city & vbNewLine
+                            If hResponse.BodyStr.Contains("businessfax") Then
+                                S_Fehlermeldung = S_Fehlermeldung & "falsche businessfax Telefonnummer: " & YeastarKontakt.businessfax & vbNewLine
                             Else
-                                If hResponse.BodyStr.Contains("company") Then
-                                    S_Fehlermeldung = S_Fehlermeldung & "falsche company: " & YeastarKontakt.company & vbNewLine
+                                If hResponse.BodyStr.Contains("city") Then
+                                    S_Fehlermeldung = S_Fehlermeldung & "falsche city: " & YeastarKontakt.city & vbNewLine
                                 Else
-                                    If hResponse.BodyStr.Contains("country") Then
-                                        S_Fehlermeldung = S_Fehlermeldung & "falsches country: " & YeastarKontakt.country & vbNewLine
+                                    If hResponse.BodyStr.Contains("company") Then
+                                        S_Fehlermeldung = S_Fehlermeldung & "falsche company: " & YeastarKontakt.company & vbNewLine
                                     Else
-                                        If hResponse.BodyStr.Contains("firstname") Then
-                                            S_Fehlermeldung = S_Fehlermeldung & "falscher Vorname: " & YeastarKontakt.firstname & vbNewLine
+                                        If hResponse.BodyStr.Contains("country") Then
+                                            S_Fehlermeldung = S_Fehlermeldung & "falsches country: " & YeastarKontakt.country & vbNewLine
                                         Else
-                                            If hResponse.BodyStr.Contains("homefax") Then
-                                                S_Fehlermeldung = S_Fehlermeldung & "falsche homefax Nummer: " & YeastarKontakt.homefax & vbNewLine
+                                            If hResponse.BodyStr.Contains("firstname") Then
+                                                S_Fehlermeldung = S_Fehlermeldung & "falscher Vorname: " & YeastarKontakt.firstname & vbNewLine
                                             Else
-                                                If hResponse.BodyStr.Contains("homenum2") Then
-                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche homenum2 Nummer: " & YeastarKontakt.homenum2 & vbNewLine
+                                                If hResponse.BodyStr.Contains("homefax") Then
+                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche homefax Nummer: " & YeastarKontakt.homefax & vbNewLine
                                                 Else
-                                                    If hResponse.BodyStr.Contains("homenum") Then
-                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche homenum Nummer: " & YeastarKontakt.homenum & vbNewLine
+                                                    If hResponse.BodyStr.Contains("homenum2") Then
+                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche homenum2 Nummer: " & YeastarKontakt.homenum2 & vbNewLine
                                                     Else
-                                                        If hResponse.BodyStr.Contains("lastname") Then
-                                                            S_Fehlermeldung = S_Fehlermeldung & "falscher Nachname: " & YeastarKontakt.lastname & vbNewLine
+                                                        If hResponse.BodyStr.Contains("homenum") Then
+                                                            S_Fehlermeldung = S_Fehlermeldung & "falsche homenum Nummer: " & YeastarKontakt.homenum & vbNewLine
                                                         Else
-                                                            If hResponse.BodyStr.Contains("mobile2") Then
-                                                                S_Fehlermeldung = S_Fehlermeldung & "falsche mobile2 Nummer: " & YeastarKontakt.mobile2 & vbNewLine
+                                                            If hResponse.BodyStr.Contains("lastname") Then
+                                                                S_Fehlermeldung = S_Fehlermeldung & "falscher Nachname: " & YeastarKontakt.lastname & vbNewLine
                                                             Else
-                                                                If hResponse.BodyStr.Contains("mobile") Then
-                                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche mobile Nummer: " & YeastarKontakt.mobile & vbNewLine
+                                                                If hResponse.BodyStr.Contains("mobile2") Then
+                                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche mobile2 Nummer: " & YeastarKontakt.mobile2 & vbNewLine
                                                                 Else
-                                                                    If hResponse.BodyStr.Contains("othernum") Then
-                                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche othernum Nummer: " & YeastarKontakt.othernum & vbNewLine
+                                                                    If hResponse.BodyStr.Contains("mobile") Then
+                                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche mobile Nummer: " & YeastarKontakt.mobile & vbNewLine
                                                                     Else
-                                                                        If hResponse.BodyStr.Contains("state") Then
-                                                                            S_Fehlermeldung = S_Fehlermeldung & "falscher state: " & YeastarKontakt.state & vbNewLine
+                                                                        If hResponse.BodyStr.Contains("othernum") Then
+                                                                            S_Fehlermeldung = S_Fehlermeldung & "falsche othernum Nummer: " & YeastarKontakt.othernum & vbNewLine
                                                                         Else
-                                                                            If hResponse.BodyStr.Contains("street") Then
-                                                                                S_Fehlermeldung = S_Fehlermeldung & "falsche Strasse: " & YeastarKontakt.street & vbNewLine
+                                                                            If hResponse.BodyStr.Contains("state") Then
+                                                                                S_Fehlermeldung = S_Fehlermeldung & "falscher state: " & YeastarKontakt.state & vbNewLine
                                                                             Else
-                                                                                If hResponse.BodyStr.Contains("zipcode") Then
-                                                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche PLZ: " & YeastarKontakt.zipcode & vbNewLine
+                                                                                If hResponse.BodyStr.Contains("street") Then
+                                                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche Strasse: " & YeastarKontakt.street & vbNewLine
                                                                                 Else
-                                                                                    S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
-                                                                                    If IsNothing(hResponse) = False Then
-                                                                                        S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
-                                                                                        S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
+                                                                                    If hResponse.BodyStr.Contains("zipcode") Then
+                                                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche PLZ: " & YeastarKontakt.zipcode & vbNewLine
+                                                                                    Else
+                                                                                        S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
+                                                                                        If IsNothing(hResponse) = False Then
+                                                                                            S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
+                                                                                            S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
+                                                                                        End If
+                                                                                        S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
+                                                                                        S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
                                                                                     End If
-                                                                                    S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
-                                                                                    S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
                                                                                 End If
                                                                             End If
                                                                         End If
@@ -294,184 +280,84 @@ Module MdlYeastarAPI_Contacts
                         End If
                     End If
                 End If
+
+                GoTo Fehler
             End If
 
-            GoTo Fehler
-        End If
+            ' ===> Hier ist alles ok, nun wird ausgewertet ob der API Aufruf erfolgreich war.
+            Protokoll.WriteEntry("Ein Fehler ist beim Absenden des Befehls nicht aufgetreten. Die Antwort wird nun ausgewertet.", 10)
+            ' Copies the body into SB1 for logging and for loading into ChilkatJSON.
+            hResponse.GetBodySb(SB1)
+            Protokoll.WriteEntry("Rückgabewert: " & SB1.ToString, 10)
 
-        ' ===> Hier ist alles ok, nun wird ausgewertet ob der API Aufruf erfolgreich war.
-        Protokoll.WriteEntry("Ein Fehler ist beim Absenden des Befehls nicht aufgetreten. Die Antwort wird nun ausgewertet.", 10)
-        ' Copies the body into SB1 for logging and for loading into ChilkatJSON.
-        hResponse.GetBodySb(SB1)
-        Protokoll.WriteEntry("Rückgabewert: " & SB1.ToString, 10)
-
-        ' ChilkatJSON still holds the request fields. It is cleared so that those fields cannot be
-        ' read back as response fields.
-        ChilkatJSON.Clear()
-        Try
-            ChilkatJSON.LoadSb(SB1)
-        Catch ex As Exception
-            S_Fehlermeldung = "!" & "Es gab einen Fehler beim Versuch die Rückgabedaten: " & SB1.ToString & " nach dem Anlegen eines Firmenkontaktes in ein JSON Object zu übernehmen." & vbNewLine
-            ' The same field checks again, this time for a body that could not be loaded as JSON.
-            If hResponse.BodyStr.Contains("email") Then
-                S_Fehlermeldung = S_Fehlermeldung & "falsche Mailadresse: *" & YeastarKontakt.email & "*" & vbNewLine
-            Else
-                If hResponse.BodyStr.Contains("businessnum2") Then
-                    S_Fehlermeldung = S_Fehlermeldung & "falsche businessnum2 Telefonnummer: " & YeastarKontakt.businessnum2 & vbNewLine
+            ' ChilkatJSON still holds the request fields. It is cleared so that those fields cannot be
+            ' read back as response fields.
+            ChilkatJSON.Clear()
+            Try
+                ChilkatJSON.LoadSb(SB1)
+            Catch ex As Exception
+                S_Fehlermeldung = "!" & "Es gab einen Fehler beim Versuch die Rückgabedaten: " & SB1.ToString & " nach dem Anlegen eines Firmenkontaktes in ein JSON Object zu übernehmen." & vbNewLine
+                ' The same field checks again, this time for a body that could not be loaded as JSON.
+                If hResponse.BodyStr.Contains("email") Then
+                    S_Fehlermeldung = S_Fehlermeldung & "falsche Mailadresse: *" & YeastarKontakt.email & "*" & vbNewLine
                 Else
-                    If hResponse.BodyStr.Contains("businessnum") Then
-                        S_Fehlermeldung = S_Fehlermeldung & "falsche businessnum Telefonnummer: " & YeastarKontakt.businessnum & vbNewLine
+                    If hResponse.BodyStr.Contains("businessnum2") Then
+                        S_Fehlermeldung = S_Fehlermeldung & "falsche businessnum2 Telefonnummer: " & YeastarKontakt.businessnum2 & vbNewLine
                     Else
-                        If hResponse.BodyStr.Contains("businessfax") Then
-                            S_Fehlermeldung = S_Fehlermeldung & "falsche businessfax Telefonnummer: " & YeastarKontakt.businessfax & vbNewLine
+                        If hResponse.BodyStr.Contains("businessnum") Then
+                            S_Fehlermeldung = S_Fehlermeldung & "falsche businessnum Telefonnummer: " & YeastarKontakt.businessnum & vbNewLine
                         Else
-                            If hResponse.BodyStr.Contains("city") Then
-                                S_Fehlermeldung = S_Fehlermeldung & "falsche city: " & YeastarKontakt.city & vbNewLine
+                            If hResponse.BodyStr.Contains("businessfax") Then
+                                S_Fehlermeldung = S_Fehlermeldung & "falsche businessfax Telefonnummer: " & YeastarKontakt.businessfax & vbNewLine
                             Else
-                                If hResponse.BodyStr.Contains("company") Then
-                                    S_Fehlermeldung = S_Fehlermeldung & "falsche company: " & YeastarKontakt.company & vbNewLine
+                                If hResponse.BodyStr.Contains("city") Then
+                                    S_Fehlermeldung = S_Fehlermeldung & "falsche city: " & YeastarKontakt.city & vbNewLine
                                 Else
-                                    If hResponse.BodyStr.Contains("country") Then
-                                        S_Fehlermeldung = S_Fehlermeldung & "falsches country: " & YeastarKontakt.country & vbNewLine
+                                    If hResponse.BodyStr.Contains("company") Then
+                                        S_Fehlermeldung = S_Fehlermeldung & "falsche company: " & YeastarKontakt.company & vbNewLine
                                     Else
-                                        If hResponse.BodyStr.Contains("firstname") Then
-                                            S_Fehlermeldung = S_Fehlermeldung & "falscher Vorname: " & YeastarKontakt.firstname & vbNewLine
+                                        If hResponse.BodyStr.Contains("country") Then
+                                            S_Fehlermeldung = S_Fehlermeldung & "falsches country: " & YeastarKontakt.country & vbNewLine
                                         Else
-                                            If hResponse.BodyStr.Contains("homefax") Then
-                                                S_Fehlermeldung = S_Fehlermeldung & "falsche homefax Nummer: " & YeastarKontakt.homefax & vbNewLine
+                                            If hResponse.BodyStr.Contains("firstname") Then
+                                                S_Fehlermeldung = S_Fehlermeldung & "falscher Vorname: " & YeastarKontakt.firstname & vbNewLine
                                             Else
-                                                If hResponse.BodyStr.Contains("homenum2") Then
-                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche homenum2 Nummer: " & YeastarKontakt.homenum2 & vbNewLine
+                                                If hResponse.BodyStr.Contains("homefax") Then
+                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche homefax Nummer: " & YeastarKontakt.homefax & vbNewLine
                                                 Else
-                                                    If hResponse.BodyStr.Contains("homenum") Then
-                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche homenum Nummer: " & YeastarKontakt.homenum & vbNewLine
+                                                    If hResponse.BodyStr.Contains("homenum2") Then
+                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche homenum2 Nummer: " & YeastarKontakt.homenum2 & vbNewLine
                                                     Else
-                                                        If hResponse.BodyStr.Contains("lastname") Then
-                                                            S_Fehlermeldung = S_Fehlermeldung & "falscher Nachname: " & YeastarKontakt.lastname & vbNewLine
+                                                        If hResponse.BodyStr.Contains("homenum") Then
+                                                            S_Fehlermeldung = S_Fehlermeldung & "falsche homenum Nummer: " & YeastarKontakt.homenum & vbNewLine
                                                         Else
-                                                            If hResponse.BodyStr.Contains("mobile2") Then
-                                                                S_Fehlermeldung = S_Fehlermeldung & "falsche mobile2 Nummer: " & YeastarKontakt.mobile2 & vbNewLine
+                                                            If hResponse.BodyStr.Contains("lastname") Then
+                                                                S_Fehlermeldung = S_Fehlermeldung & "falscher Nachname: " & YeastarKontakt.lastname & vbNewLine
                                                             Else
-                                                                If hResponse.BodyStr.Contains("mobile") Then
-                                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche mobile Nummer: " & YeastarKontakt.mobile & vbNewLine
+                                                                If hResponse.BodyStr.Contains("mobile2") Then
+                                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche mobile2 Nummer: " & YeastarKontakt.mobile2 & vbNewLine
                                                                 Else
-                                                                    If hResponse.BodyStr.Contains("othernum") Then
-                                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche othernum Nummer: " & YeastarKontakt.othernum & vbNewLine
+                                                                    If hResponse.BodyStr.Contains("mobile") Then
+                                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche mobile Nummer: " & YeastarKontakt.mobile & vbNewLine
                                                                     Else
-                                                                        If hResponse.BodyStr.Contains("state") Then
-                                                                            S_Fehlermeldung = S_Fehlermeldung & "falscher state: " & YeastarKontakt.state & vbNewLine
+                                                                        If hResponse.BodyStr.Contains("othernum") Then
+                                                                            S_Fehlermeldung = S_Fehlermeldung & "falsche othernum Nummer: " & YeastarKontakt.othernum & vbNewLine
                                                                         Else
-                                                                            If hResponse.BodyStr.Contains("street") Then
-                                                                                S_Fehlermeldung = S_Fehlermeldung & "falsche Strasse: " & YeastarKontakt.street & vbNewLine
+                                                                            If hResponse.BodyStr.Contains("state") Then
+                                                                                S_Fehlermeldung = S_Fehlermeldung & "falscher state: " & YeastarKontakt.state & vbNewLine
                                                                             Else
-                                                                                If hResponse.BodyStr.Contains("zipcode") Then
-                                                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche PLZ: " & YeastarKontakt.zipcode & vbNewLine
+                                                                                If hResponse.BodyStr.Contains("street") Then
+                                                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche Strasse: " & YeastarKontakt.street & vbNewLine
                                                                                 Else
-                                                                                    S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
-                                                                                    S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
-                                                                                    S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
-                                                                                    S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
-                                                                                    S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
-                                                                                    S_Fehlermeldung = S_Fehlermeldung & ex.Message & vbNewLine
-                                                                                    S_Fehlermeldung = S_Fehlermeldung & "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
-                                                                                End If
-                                                                            End If
-                                                                        End If
-                                                                    End If
-                                                                End If
-                                                            End If
-                                                        End If
-                                                    End If
-                                                End If
-                                            End If
-                                        End If
-                                    End If
-                                End If
-                            End If
-                        End If
-                    End If
-                End If
-            End If
-
-            GoTo Fehler
-        End Try
-
-        ' ==> Test ob Erfolg
-        If ChilkatJSON.StringOf("status") <> "Success" Then
-            S_Fehlermeldung = "Es gab einen Fehler: " & vbNewLine
-            ' The same field checks for a parsed response whose status is not Success.
-            If hResponse.BodyStr.Contains("email") Then
-                S_Fehlermeldung = S_Fehlermeldung & "falsche Mailadresse: *" & YeastarKontakt.email & "*" & vbNewLine
-            Else
-                If hResponse.BodyStr.Contains("businessnum2") Then
-                    S_Fehlermeldung = S_Fehlermeldung & "falsche businessnum2 Telefonnummer: " & YeastarKontakt.businessnum2 & vbNewLine
-                Else
-                    If hResponse.BodyStr.Contains("businessnum") Then
-                        S_Fehlermeldung = S_Fehlermeldung & "falsche businessnum Telefonnummer: " & YeastarKontakt.businessnum & vbNewLine
-                    Else
-                        If hResponse.BodyStr.Contains("businessfax") Then
-                            S_Fehlermeldung = S_Fehlermeldung & "falsche businessfax Telefonnummer: " & YeastarKontakt.businessfax & vbNewLine
-                        Else
-                            If hResponse.BodyStr.Contains("city") Then
-                                S_Fehlermeldung = S_Fehlermeldung & "falsche city: " & YeastarKontakt.city & vbNewLine
-                            Else
-                                If hResponse.BodyStr.Contains("company") Then
-                                    S_Fehlermeldung = S_Fehlermeldung & "falsche company: " & YeastarKontakt.company & vbNewLine
-                                Else
-                                    If hResponse.BodyStr.Contains("country") Then
-                                        S_Fehlermeldung = S_Fehlermeldung & "falsches country: " & YeastarKontakt.country & vbNewLine
-                                    Else
-                                        If hResponse.BodyStr.Contains("firstname") Then
-                                            S_Fehlermeldung = S_Fehlermeldung & "falscher Vorname: " & YeastarKontakt.firstname & vbNewLine
-                                        Else
-                                            If hResponse.BodyStr.Contains("homefax") Then
-                                                S_Fehlermeldung = S_Fehlermeldung & "falsche homefax Nummer: " & YeastarKontakt.homefax & vbNewLine
-                                            Else
-                                                If hResponse.BodyStr.Contains("homenum2") Then
-                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche homenum2 Nummer: " & YeastarKontakt.homenum2 & vbNewLine
-                                                Else
-                                                    If hResponse.BodyStr.Contains("homenum") Then
-                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche homenum Nummer: " & YeastarKontakt.homenum & vbNewLine
-                                                    Else
-                                                        If hResponse.BodyStr.Contains("lastname") Then
-                                                            S_Fehlermeldung = S_Fehlermeldung & "falscher Nachname: " & YeastarKontakt.lastname & vbNewLine
-                                                        Else
-                                                            If hResponse.BodyStr.Contains("mobile2") Then
-                                                                S_Fehlermeldung = S_Fehlermeldung & "falsche mobile2 Nummer: " & YeastarKontakt.mobile2 & vbNewLine
-                                                            Else
-                                                                If hResponse.BodyStr.Contains("mobile") Then
-                                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche mobile Nummer: " & YeastarKontakt.mobile & vbNewLine
-                                                                Else
-                                                                    If hResponse.BodyStr.Contains("othernum") Then
-                                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche othernum Nummer: " & YeastarKontakt.othernum & vbNewLine
-                                                                    Else
-                                                                        If hResponse.BodyStr.Contains("state") Then
-                                                                            S_Fehlermeldung = S_Fehlermeldung & "falscher state: " & YeastarKontakt.state & vbNewLine
-                                                                        Else
-                                                                            If hResponse.BodyStr.Contains("street") Then
-                                                                                S_Fehlermeldung = S_Fehlermeldung & "falsche Strasse: " & YeastarKontakt.street & vbNewLine
-                                                                            Else
-                                                                                If hResponse.BodyStr.Contains("zipcode") Then
-                                                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche PLZ: " & YeastarKontakt.zipcode & vbNewLine
-                                                                                Else
-                                                                                    ' This fallback replaces the message instead of
-                                                                                    ' appending to it. The code 10142 in the body is
-                                                                                    ' reported as the limit of company contacts reached,
-                                                                                    ' and then the address and the raw response are left
-                                                                                    ' out. The code 10140 together with "email" adds a
-                                                                                    ' line about an invalid mail address.
-                                                                                    S_Fehlermeldung = "!" & "Es gab einen Fehler beim Versuch einen Firmenkontakt in der Telefonanlage anzulegen: " & SB1.ToString & vbNewLine
-                                                                                    If SB1.ToString.Contains("10140") And SB1.ToString.Contains("email") Then
-                                                                                        S_Fehlermeldung = S_Fehlermeldung & "Die Mailadresse ist ungültig: " & YeastarKontakt.email & vbNewLine
-                                                                                    End If
-                                                                                    If SB1.ToString.Contains("10142") = True Then
-                                                                                        S_Fehlermeldung = S_Fehlermeldung & vbNewLine & vbNewLine & "Die maximale Anzahl an Firmenkontakten ist erreicht!" & vbNewLine & vbNewLine
+                                                                                    If hResponse.BodyStr.Contains("zipcode") Then
+                                                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche PLZ: " & YeastarKontakt.zipcode & vbNewLine
                                                                                     Else
                                                                                         S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
                                                                                         S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
                                                                                         S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
                                                                                         S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
                                                                                         S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
+                                                                                        S_Fehlermeldung = S_Fehlermeldung & ex.Message & vbNewLine
                                                                                         S_Fehlermeldung = S_Fehlermeldung & "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
                                                                                     End If
                                                                                 End If
@@ -491,10 +377,110 @@ Module MdlYeastarAPI_Contacts
                         End If
                     End If
                 End If
-            End If
 
-            GoTo Fehler
-        End If
+                GoTo Fehler
+            End Try
+
+            ' ==> Test ob Erfolg
+            If ChilkatJSON.StringOf("status") <> "Success" Then
+                S_Fehlermeldung = "Es gab einen Fehler: " & vbNewLine
+                ' The same field checks for a parsed response whose status is not Success.
+                If hResponse.BodyStr.Contains("email") Then
+                    S_Fehlermeldung = S_Fehlermeldung & "falsche Mailadresse: *" & YeastarKontakt.email & "*" & vbNewLine
+                Else
+                    If hResponse.BodyStr.Contains("businessnum2") Then
+                        S_Fehlermeldung = S_Fehlermeldung & "falsche businessnum2 Telefonnummer: " & YeastarKontakt.businessnum2 & vbNewLine
+                    Else
+                        If hResponse.BodyStr.Contains("businessnum") Then
+                            S_Fehlermeldung = S_Fehlermeldung & "falsche businessnum Telefonnummer: " & YeastarKontakt.businessnum & vbNewLine
+                        Else
+                            If hResponse.BodyStr.Contains("businessfax") Then
+                                S_Fehlermeldung = S_Fehlermeldung & "falsche businessfax Telefonnummer: " & YeastarKontakt.businessfax & vbNewLine
+                            Else
+                                If hResponse.BodyStr.Contains("city") Then
+                                    S_Fehlermeldung = S_Fehlermeldung & "falsche city: " & YeastarKontakt.city & vbNewLine
+                                Else
+                                    If hResponse.BodyStr.Contains("company") Then
+                                        S_Fehlermeldung = S_Fehlermeldung & "falsche company: " & YeastarKontakt.company & vbNewLine
+                                    Else
+                                        If hResponse.BodyStr.Contains("country") Then
+                                            S_Fehlermeldung = S_Fehlermeldung & "falsches country: " & YeastarKontakt.country & vbNewLine
+                                        Else
+                                            If hResponse.BodyStr.Contains("firstname") Then
+                                                S_Fehlermeldung = S_Fehlermeldung & "falscher Vorname: " & YeastarKontakt.firstname & vbNewLine
+                                            Else
+                                                If hResponse.BodyStr.Contains("homefax") Then
+                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche homefax Nummer: " & YeastarKontakt.homefax & vbNewLine
+                                                Else
+                                                    If hResponse.BodyStr.Contains("homenum2") Then
+                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche homenum2 Nummer: " & YeastarKontakt.homenum2 & vbNewLine
+                                                    Else
+                                                        If hResponse.BodyStr.Contains("homenum") Then
+                                                            S_Fehlermeldung = S_Fehlermeldung & "falsche homenum Nummer: " & YeastarKontakt.homenum & vbNewLine
+                                                        Else
+                                                            If hResponse.BodyStr.Contains("lastname") Then
+                                                                S_Fehlermeldung = S_Fehlermeldung & "falscher Nachname: " & YeastarKontakt.lastname & vbNewLine
+                                                            Else
+                                                                If hResponse.BodyStr.Contains("mobile2") Then
+                                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche mobile2 Nummer: " & YeastarKontakt.mobile2 & vbNewLine
+                                                                Else
+                                                                    If hResponse.BodyStr.Contains("mobile") Then
+                                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche mobile Nummer: " & YeastarKontakt.mobile & vbNewLine
+                                                                    Else
+                                                                        If hResponse.BodyStr.Contains("othernum") Then
+                                                                            S_Fehlermeldung = S_Fehlermeldung & "falsche othernum Nummer: " & YeastarKontakt.othernum & vbNewLine
+                                                                        Else
+                                                                            If hResponse.BodyStr.Contains("state") Then
+                                                                                S_Fehlermeldung = S_Fehlermeldung & "falscher state: " & YeastarKontakt.state & vbNewLine
+                                                                            Else
+                                                                                If hResponse.BodyStr.Contains("street") Then
+                                                                                    S_Fehlermeldung = S_Fehlermeldung & "falsche Strasse: " & YeastarKontakt.street & vbNewLine
+                                                                                Else
+                                                                                    If hResponse.BodyStr.Contains("zipcode") Then
+                                                                                        S_Fehlermeldung = S_Fehlermeldung & "falsche PLZ: " & YeastarKontakt.zipcode & vbNewLine
+                                                                                    Else
+                                                                                        ' This fallback replaces the message instead of
+                                                                                        ' appending to it. The code 10142 in the body is
+                                                                                        ' reported as the limit of company contacts reached,
+                                                                                        ' and then the address and the raw response are left
+                                                                                        ' out. The code 10140 together with "email" adds a
+                                                                                        ' line about an invalid mail address.
+                                                                                        S_Fehlermeldung = "!" & "Es gab einen Fehler beim Versuch einen Firmenkontakt in der Telefonanlage anzulegen: " & SB1.ToString & vbNewLine
+                                                                                        If SB1.ToString.Contains("10140") And SB1.ToString.Contains("email") Then
+                                                                                            S_Fehlermeldung = S_Fehlermeldung & "Die Mailadresse ist ungültig: " & YeastarKontakt.email & vbNewLine
+                                                                                        End If
+                                                                                        If SB1.ToString.Contains("10142") = True Then
+                                                                                            S_Fehlermeldung = S_Fehlermeldung & vbNewLine & vbNewLine & "Die maximale Anzahl an Firmenkontakten ist erreicht!" & vbNewLine & vbNewLine
+                                                                                        Else
+                                                                                            S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
+                                                                                            S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
+                                                                                            S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
+                                                                                            S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
+                                                                                            S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
+                                                                                            S_Fehlermeldung = S_Fehlermeldung & "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
+                                                                                        End If
+                                                                                    End If
+                                                                                End If
+                                                                            End If
+                                                                        End If
+                                                                    End If
+                                                                End If
+                                                            End If
+                                                        End If
+                                                    End If
+                                                End If
+                                            End If
+                                        End If
+                                    End If
+                                End If
+                            End If
+                        End If
+                    End If
+                End If
+
+                GoTo Fehler
+            End If
+        End SyncLock
 
         ' ===> Ergebnis zurückgeben
         Return ""
@@ -528,7 +514,6 @@ Fehler:
     ''' </remarks>
     Public Function YeastarAPI_Contact_Query(Optional ByVal ID As String = "") As String
 
-        Dim S_Versuche As Integer ' Helferzähler für die Sleeps       
         Dim S_Fehlermeldung As String '  Rückgabe des Funktion, enthält im Fehlerfall den Fehlertext          
         Dim SB1 As New Chilkat.StringBuilder ' Stringbuilder zum empfang der HTTP Response
         Dim hResponse As Chilkat.HttpResponse ' HTTP Response zum Empfang der Antwort vom Web
@@ -550,138 +535,130 @@ Fehler:
             GoTo Fehler
         End If
 
-        ' ===> Das JSON-Objekt mit der Kontakt-ID für die Anfrage absetzen.
-        ChilkatJSON.Clear()
-        ' ID must not be Nothing, because Or evaluates both operands and ToLower runs even for an
-        ' empty ID. Any spelling of "all" is normalized to lowercase "all", and the table refresh
-        ' further down relies on that.
-        If ID = "" Or ID.ToLower = "all" Then
-            ID = "all"
-            ChilkatJSON.UpdateString("id", "all")
-        Else
-            ChilkatJSON.UpdateString("id", ID)
-        End If
+        SyncLock ChilkatSperre
+            ' ===> Das JSON-Objekt mit der Kontakt-ID für die Anfrage absetzen.
+            ChilkatJSON.Clear()
+            ' ID must not be Nothing, because Or evaluates both operands and ToLower runs even for an
+            ' empty ID. Any spelling of "all" is normalized to lowercase "all", and the table refresh
+            ' further down relies on that.
+            If ID = "" Or ID.ToLower = "all" Then
+                ID = "all"
+                ChilkatJSON.UpdateString("id", "all")
+            Else
+                ChilkatJSON.UpdateString("id", ID)
+            End If
 
-        ' ===> Dann das JSON Objekt für den Post Befehl übergeben
-        S_Versuche = 0
-        ' Same bounded wait for the shared objects as in YeastarAPI_Contact_Add.
-        Do While ChilkatHTTP_Execute And S_Versuche < 500
-            Threading.Thread.Sleep(S_Versuche)
-            S_Versuche += 1
-        Loop
-        ChilkatHTTP_Execute = True
-        ' Same address shape as for adding. The token stays in the query string and is masked only
-        ' in the log.
-        Adresse = Yeastaradresse & ":" & YeastarPort & "/api/v2.0.0/companycontacts/query?token=" & YeastarToken
-        hResponse = ChilKatHTTP.PostJson3(Adresse, "application/json;charset=utf-8", ChilkatJSON)
-        ' Released before the response is checked, and the checks then work on the local
-        ' hResponse.
-        ChilkatHTTP_Execute = False
+            ' ===> Dann das JSON Objekt für den Post Befehl übergeben
+            ' Same address shape as for adding. The token stays in the query string and is masked only
+            ' in the log.
+            Adresse = Yeastaradresse & ":" & YeastarPort & "/api/v2.0.0/companycontacts/query?token=" & YeastarToken
+            hResponse = ChilKatHTTP.PostJson3(Adresse, "application/json;charset=utf-8", ChilkatJSON)
 
-        ' ===> Test ob beim Versand an die Gegenstelle was nicht passt.
-        If ChilKatHTTP.LastMethodSuccess = False Then
-            ' Bei einem Fehler wird immer der Statuscode 400 verwendet ansonsten ist rückstatus 200 und alles ok!
-            S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch die Kontakte aus der Yeastar auszulesen " & vbNewLine
-            S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
-            If IsNothing(hResponse) = False Then
+            ' ===> Test ob beim Versand an die Gegenstelle was nicht passt.
+            If ChilKatHTTP.LastMethodSuccess = False Then
+                ' Bei einem Fehler wird immer der Statuscode 400 verwendet ansonsten ist rückstatus 200 und alles ok!
+                S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch die Kontakte aus der Yeastar auszulesen " & vbNewLine
+                S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
+                If IsNothing(hResponse) = False Then
+                    S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
+                    S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
+                End If
+                S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
+                S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
+
+                GoTo Fehler
+            End If
+
+            ' ==> Statust prüfen
+            If hResponse.StatusCode = 200 = False Then
+                ' Bei einem Fehler wird immer der Statuscode 400 verwendet ansonsten ist rückstatus 200 und alles ok!
+                S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch die Kontakte aus der Yeastar auszulesen. Der Statuscode ist nicht 200 sondern:" & hResponse.StatusCode.ToString & vbNewLine
+                S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
+                If IsNothing(hResponse) = False Then
+                    S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
+                    S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
+                End If
+                S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
+                S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
+
+                GoTo Fehler
+            End If
+
+            ' ===> Hier ist alles ok, nun wird ausgewertet ob der API Aufruf erfolgreich war.
+            hResponse.GetBodySb(SB1)
+            ' Drops the request field "id" before the answer is loaded.
+            ChilkatJSON.Clear()
+            Try
+                ChilkatJSON.LoadSb(SB1)
+            Catch ex As Exception
+                S_Fehlermeldung = "!" & "Es gab einen Fehler beim Versuch die Rückgabedaten: " & SB1.ToString & " bei mAuslesen der Kontakte in ein JSON Object zu übernehmen." & vbNewLine
+                S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
                 S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
                 S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
-            End If
-            S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
-            S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
+                S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
+                S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
+                S_Fehlermeldung = S_Fehlermeldung & ex.Message & vbNewLine
+                S_Fehlermeldung = S_Fehlermeldung & "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
+                GoTo Fehler
+            End Try
 
-            GoTo Fehler
-        End If
-
-        ' ==> Statust prüfen
-        If hResponse.StatusCode = 200 = False Then
-            ' Bei einem Fehler wird immer der Statuscode 400 verwendet ansonsten ist rückstatus 200 und alles ok!
-            S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch die Kontakte aus der Yeastar auszulesen. Der Statuscode ist nicht 200 sondern:" & hResponse.StatusCode.ToString & vbNewLine
-            S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
-            If IsNothing(hResponse) = False Then
+            ' ==> Test ob Erfolg
+            If ChilkatJSON.StringOf("status") <> "Success" Then
+                S_Fehlermeldung = "!" & "Es gab einen Fehler beim Versuch die Kontakt aus der Telefonanlage auszulesen: " & SB1.ToString & vbNewLine
+                S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
                 S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
                 S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
+                S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
+                S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
+                S_Fehlermeldung = S_Fehlermeldung & "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
+                GoTo Fehler
             End If
-            S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
-            S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
 
-            GoTo Fehler
-        End If
+            ' This count is only used by the refresh below. For an empty or missing array the loop
+            ' does not run, and after the delete the table stays empty.
+            I_Anzahl_Kontakte = ChilkatJSON.SizeOfArray("companycontacts")
 
-        ' ===> Hier ist alles ok, nun wird ausgewertet ob der API Aufruf erfolgreich war.
-        hResponse.GetBodySb(SB1)
-        ' Drops the request field "id" before the answer is loaded.
-        ChilkatJSON.Clear()
-        Try
-            ChilkatJSON.LoadSb(SB1)
-        Catch ex As Exception
-            S_Fehlermeldung = "!" & "Es gab einen Fehler beim Versuch die Rückgabedaten: " & SB1.ToString & " bei mAuslesen der Kontakte in ein JSON Object zu übernehmen." & vbNewLine
-            S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
-            S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
-            S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
-            S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
-            S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
-            S_Fehlermeldung = S_Fehlermeldung & ex.Message & vbNewLine
-            S_Fehlermeldung = S_Fehlermeldung & "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
-            GoTo Fehler
-        End Try
+            ' ===> Wenn alle Kontakte abgefragt worden sind, dann vorhandene Kontakte löschen.
+            If ID.ToLower = "all" Then
+                ' ===> Liste der vorhandenen Kontakte löschen.
+                FBDeleteTableContent("Y_KONTAKTE", Nothing)
 
-        ' ==> Test ob Erfolg
-        If ChilkatJSON.StringOf("status") <> "Success" Then
-            S_Fehlermeldung = "!" & "Es gab einen Fehler beim Versuch die Kontakt aus der Telefonanlage auszulesen: " & SB1.ToString & vbNewLine
-            S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
-            S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
-            S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
-            S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
-            S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
-            S_Fehlermeldung = S_Fehlermeldung & "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
-            GoTo Fehler
-        End If
+                ' ===> Generator Reset
+                FBGeneratorReset("Y_KONTAKTE")
+                While I < I_Anzahl_Kontakte
+                    ' Hashtable.Add throws on a key that already exists, so the table has to be
+                    ' cleared for every contact.
+                    HTProgramm.Clear()
+                    ChilkatJSON.I = I
+                    ' YID takes the contact id from the phone system. It is the same id that the query
+                    ' and delete requests send as "id".
+                    HTProgramm.Add("YID", ChilkatJSON.StringOf("companycontacts[i].id"))
+                    HTProgramm.Add("firstname", ChilkatJSON.StringOf("companycontacts[i].firstname"))
+                    HTProgramm.Add("lastname", ChilkatJSON.StringOf("companycontacts[i].lastname"))
+                    HTProgramm.Add("email", ChilkatJSON.StringOf("companycontacts[i].email"))
+                    HTProgramm.Add("company", ChilkatJSON.StringOf("companycontacts[i].company"))
+                    HTProgramm.Add("businessnum", ChilkatJSON.StringOf("companycontacts[i].businessnum"))
+                    HTProgramm.Add("businessnum2", ChilkatJSON.StringOf("companycontacts[i].businessnum2"))
+                    HTProgramm.Add("businessfax", ChilkatJSON.StringOf("companycontacts[i].businessfax"))
+                    HTProgramm.Add("mobile", ChilkatJSON.StringOf("companycontacts[i].mobile"))
+                    HTProgramm.Add("mobile2", ChilkatJSON.StringOf("companycontacts[i].mobile2"))
+                    HTProgramm.Add("homenum", ChilkatJSON.StringOf("companycontacts[i].homenum"))
+                    HTProgramm.Add("homenum2", ChilkatJSON.StringOf("companycontacts[i].homenum2"))
+                    HTProgramm.Add("homefax", ChilkatJSON.StringOf("companycontacts[i].homefax"))
+                    HTProgramm.Add("othernum", ChilkatJSON.StringOf("companycontacts[i].othernum"))
+                    HTProgramm.Add("zipcode", ChilkatJSON.StringOf("companycontacts[i].zipcode"))
+                    HTProgramm.Add("street", ChilkatJSON.StringOf("companycontacts[i].street"))
+                    HTProgramm.Add("city", ChilkatJSON.StringOf("companycontacts[i].city"))
+                    HTProgramm.Add("state", ChilkatJSON.StringOf("companycontacts[i].state"))
+                    HTProgramm.Add("country", ChilkatJSON.StringOf("companycontacts[i].country"))
+                    ' Each contact is inserted on its own. The table was emptied above, so no existing
+                    ' row is updated.
+                    FBSQL_UpdateOrInsert_Hash(FBSQLUorI_ENUM.INSERT, "Y_KONTAKTE", HTProgramm, "")
+                    I += 1
+                End While
 
-        ' This count is only used by the refresh below. For an empty or missing array the loop
-        ' does not run, and after the delete the table stays empty.
-        I_Anzahl_Kontakte = ChilkatJSON.SizeOfArray("companycontacts")
-
-        ' ===> Wenn alle Kontakte abgefragt worden sind, dann vorhandene Kontakte löschen.
-        If ID.ToLower = "all" Then
-            ' ===> Liste der vorhandenen Kontakte löschen.
-            FBDeleteTableContent("Y_KONTAKTE", Nothing)
-
-            ' ===> Generator Reset
-            FBGeneratorReset("Y_KONTAKTE")
-            While I < I_Anzahl_Kontakte
-                ' Hashtable.Add throws on a key that already exists, so the table has to be
-                ' cleared for every contact.
-                HTProgramm.Clear()
-                ChilkatJSON.I = I
-                ' YID takes the contact id from the phone system. It is the same id that the query
-                ' and delete requests send as "id".
-                HTProgramm.Add("YID", ChilkatJSON.StringOf("companycontacts[i].id"))
-                HTProgramm.Add("firstname", ChilkatJSON.StringOf("companycontacts[i].firstname"))
-                HTProgramm.Add("lastname", ChilkatJSON.StringOf("companycontacts[i].lastname"))
-                HTProgramm.Add("email", ChilkatJSON.StringOf("companycontacts[i].email"))
-                HTProgramm.Add("company", ChilkatJSON.StringOf("companycontacts[i].company"))
-                HTProgramm.Add("businessnum", ChilkatJSON.StringOf("companycontacts[i].businessnum"))
-                HTProgramm.Add("businessnum2", ChilkatJSON.StringOf("companycontacts[i].businessnum2"))
-                HTProgramm.Add("businessfax", ChilkatJSON.StringOf("companycontacts[i].businessfax"))
-                HTProgramm.Add("mobile", ChilkatJSON.StringOf("companycontacts[i].mobile"))
-                HTProgramm.Add("mobile2", ChilkatJSON.StringOf("companycontacts[i].mobile2"))
-                HTProgramm.Add("homenum", ChilkatJSON.StringOf("companycontacts[i].homenum"))
-                HTProgramm.Add("homenum2", ChilkatJSON.StringOf("companycontacts[i].homenum2"))
-                HTProgramm.Add("homefax", ChilkatJSON.StringOf("companycontacts[i].homefax"))
-                HTProgramm.Add("othernum", ChilkatJSON.StringOf("companycontacts[i].othernum"))
-                HTProgramm.Add("zipcode", ChilkatJSON.StringOf("companycontacts[i].zipcode"))
-                HTProgramm.Add("street", ChilkatJSON.StringOf("companycontacts[i].street"))
-                HTProgramm.Add("city", ChilkatJSON.StringOf("companycontacts[i].city"))
-                HTProgramm.Add("state", ChilkatJSON.StringOf("companycontacts[i].state"))
-                HTProgramm.Add("country", ChilkatJSON.StringOf("companycontacts[i].country"))
-                ' Each contact is inserted on its own. The table was emptied above, so no existing
-                ' row is updated.
-                FBSQL_UpdateOrInsert_Hash(FBSQLUorI_ENUM.INSERT, "Y_KONTAKTE", HTProgramm, "")
-                I += 1
-            End While
-
-        End If
+            End If
+        End SyncLock
 
         Return ""
 
@@ -708,7 +685,6 @@ Fehler:
     ''' </remarks>
     Public Function YeastarAPI_Contact_Delete(Optional ByVal ID As String = "") As String
 
-        Dim S_Versuche As Integer ' Helferzähler für die Sleeps       
         Dim S_Fehlermeldung As String '  Rückgabe des Funktion, enthält im Fehlerfall den Fehlertext          
         Dim SB1 As New Chilkat.StringBuilder ' Stringbuilder zum empfang der HTTP Response
         Dim HTProgramm As New Hashtable
@@ -731,108 +707,101 @@ Fehler:
                 GoTo Fehler
             End If
 
-            ' ===> Das JSON-Objekt mit der Kontakt-ID für die Anfrage absetzen.
-            ChilkatJSON.Clear()
-            ' Same rule as in the query. After the first pass ID already holds "all", so later
-            ' passes send the same request.
-            If ID = "" Or ID.ToLower = "all" Then
-                ID = "all"
-                ChilkatJSON.UpdateString("id", "all")
-            Else
-                ChilkatJSON.UpdateString("id", ID)
-            End If
-
-            ' ===> Dann das JSON Objekt für den Post Befehl übergeben
-            S_Versuche = 0
-            ' Same bounded wait, repeated in every pass.
-            Do While ChilkatHTTP_Execute And S_Versuche < 500
-                Threading.Thread.Sleep(S_Versuche)
-                S_Versuche += 1
-            Loop
-            ChilkatHTTP_Execute = True
-            ' Same address shape. The token read here is the one fetched at the start of this
-            ' pass.
-            Adresse = Yeastaradresse & ":" & YeastarPort & "/api/v2.0.0/companycontacts/delete?token=" & YeastarToken
-            hResponse = ChilKatHTTP.PostJson3(Adresse, "application/json;charset=utf-8", ChilkatJSON)
-            ' Released before the checks, as in the other two functions.
-            ChilkatHTTP_Execute = False
-
-            ' ===> Test ob beim Versand an die Gegenstelle was nicht passt.
-            If ChilKatHTTP.LastMethodSuccess = False Then
-                ' Bei einem Fehler wird immer der Statuscode 400 verwendet ansonsten ist rückstatus 200 und alles ok!
-                If ID = "all" Then
-                    S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch alle Kontakte in der Yeastar zu löschen." & vbNewLine
+            SyncLock ChilkatSperre
+                ' ===> Das JSON-Objekt mit der Kontakt-ID für die Anfrage absetzen.
+                ChilkatJSON.Clear()
+                ' Same rule as in the query. After the first pass ID already holds "all", so later
+                ' passes send the same request.
+                If ID = "" Or ID.ToLower = "all" Then
+                    ID = "all"
+                    ChilkatJSON.UpdateString("id", "all")
                 Else
-                    S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch den Kontakt mit der ID: " & ID & " aus der Yeastar zu löschen." & vbNewLine
+                    ChilkatJSON.UpdateString("id", ID)
                 End If
-                S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
-                If IsNothing(hResponse) = False Then
+
+                ' ===> Dann das JSON Objekt für den Post Befehl übergeben
+                ' Same address shape. The token read here is the one fetched at the start of this
+                ' pass.
+                Adresse = Yeastaradresse & ":" & YeastarPort & "/api/v2.0.0/companycontacts/delete?token=" & YeastarToken
+                hResponse = ChilKatHTTP.PostJson3(Adresse, "application/json;charset=utf-8", ChilkatJSON)
+
+                ' ===> Test ob beim Versand an die Gegenstelle was nicht passt.
+                If ChilKatHTTP.LastMethodSuccess = False Then
+                    ' Bei einem Fehler wird immer der Statuscode 400 verwendet ansonsten ist rückstatus 200 und alles ok!
+                    If ID = "all" Then
+                        S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch alle Kontakte in der Yeastar zu löschen." & vbNewLine
+                    Else
+                        S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch den Kontakt mit der ID: " & ID & " aus der Yeastar zu löschen." & vbNewLine
+                    End If
+                    S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
+                    If IsNothing(hResponse) = False Then
+                        S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
+                        S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
+                    End If
+                    S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
+                    S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
+
+                    GoTo Fehler
+                End If
+
+                ' ==> Statust prüfen
+                If hResponse.StatusCode = 200 = False Then
+                    ' Bei einem Fehler wird immer der Statuscode 400 verwendet ansonsten ist rückstatus 200 und alles ok!
+                    If ID = "all" Then
+                        S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch alle Kontakte in der Yeastar zu löschen. Der Statuscode ist nicht 200 sondern:" & hResponse.StatusCode.ToString & vbNewLine
+                    Else
+                        S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch den Kontakt mit der ID: " & ID & " aus der Yeastar zu löschen. Der Statuscode ist nicht 200 sondern:" & hResponse.StatusCode.ToString & vbNewLine & vbNewLine
+                    End If
+                    S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
+                    If IsNothing(hResponse) = False Then
+                        S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
+                        S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
+                    End If
+                    S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
+                    S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
+
+                    GoTo Fehler
+                End If
+
+                ' ===> Hier ist alles ok, nun wird ausgewertet ob der API Aufruf erfolgreich war.
+                hResponse.GetBodySb(SB1)
+                ' Drops the request field "id" before the answer of this pass is loaded.
+                ChilkatJSON.Clear()
+                Try
+                    ChilkatJSON.LoadSb(SB1)
+                Catch ex As Exception
+                    If ID = "all" Then
+                        S_Fehlermeldung = "!" & "Es gab einen Fehler beim Versuch die Rückgabedaten: " & SB1.ToString & " beim Löschen aller der Kontakte in ein JSON Object zu übernehmen." & vbNewLine
+                    Else
+                        S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch den Kontakt mit der ID: " & ID & " aus der Yeastar zu löschen. Der Statuscode ist nicht 200 sondern:" & hResponse.StatusCode.ToString & vbNewLine & vbNewLine
+                    End If
+                    S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
                     S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
                     S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
-                End If
-                S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
-                S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
+                    S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
+                    S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
+                    S_Fehlermeldung = S_Fehlermeldung & ex.Message & vbNewLine
+                    S_Fehlermeldung = S_Fehlermeldung & "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
+                    GoTo Fehler
+                End Try
 
-                GoTo Fehler
-            End If
-
-            ' ==> Statust prüfen
-            If hResponse.StatusCode = 200 = False Then
-                ' Bei einem Fehler wird immer der Statuscode 400 verwendet ansonsten ist rückstatus 200 und alles ok!
-                If ID = "all" Then
-                    S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch alle Kontakte in der Yeastar zu löschen. Der Statuscode ist nicht 200 sondern:" & hResponse.StatusCode.ToString & vbNewLine
-                Else
-                    S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch den Kontakt mit der ID: " & ID & " aus der Yeastar zu löschen. Der Statuscode ist nicht 200 sondern:" & hResponse.StatusCode.ToString & vbNewLine & vbNewLine
-                End If
-                S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
-                If IsNothing(hResponse) = False Then
+                ' ==> Test ob Erfolg
+                ' Wenn der Kontakt nicht existiert dann gilt das als ok!
+                If ChilkatJSON.StringOf("status") <> "Success" AndAlso SB1.ToString.Contains("10141") = False Then
+                    If ID = "all" Then
+                        S_Fehlermeldung = "!" & "Es gab einen Fehler beim Versuch die Kontaktdaten aus der Yeastar zu löschen.: " & SB1.ToString & vbNewLine
+                    Else
+                        S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch den Kontakt mit der ID: " & ID & " aus der Yeastar zu löschen. JSON ist nicht success=true ! " & SB1.ToString & vbNewLine
+                    End If
+                    S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
                     S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
                     S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
+                    S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
+                    S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
+                    S_Fehlermeldung = S_Fehlermeldung & "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
+                    GoTo Fehler
                 End If
-                S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
-                S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
-
-                GoTo Fehler
-            End If
-
-            ' ===> Hier ist alles ok, nun wird ausgewertet ob der API Aufruf erfolgreich war.
-            hResponse.GetBodySb(SB1)
-            ' Drops the request field "id" before the answer of this pass is loaded.
-            ChilkatJSON.Clear()
-            Try
-                ChilkatJSON.LoadSb(SB1)
-            Catch ex As Exception
-                If ID = "all" Then
-                    S_Fehlermeldung = "!" & "Es gab einen Fehler beim Versuch die Rückgabedaten: " & SB1.ToString & " beim Löschen aller der Kontakte in ein JSON Object zu übernehmen." & vbNewLine
-                Else
-                    S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch den Kontakt mit der ID: " & ID & " aus der Yeastar zu löschen. Der Statuscode ist nicht 200 sondern:" & hResponse.StatusCode.ToString & vbNewLine & vbNewLine
-                End If
-                S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
-                S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
-                S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
-                S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
-                S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
-                S_Fehlermeldung = S_Fehlermeldung & ex.Message & vbNewLine
-                S_Fehlermeldung = S_Fehlermeldung & "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
-                GoTo Fehler
-            End Try
-
-            ' ==> Test ob Erfolg
-            ' Wenn der Kontakt nicht existiert dann gilt das als ok!
-            If ChilkatJSON.StringOf("status") <> "Success" AndAlso SB1.ToString.Contains("10141") = False Then
-                If ID = "all" Then
-                    S_Fehlermeldung = "!" & "Es gab einen Fehler beim Versuch die Kontaktdaten aus der Yeastar zu löschen.: " & SB1.ToString & vbNewLine
-                Else
-                    S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch den Kontakt mit der ID: " & ID & " aus der Yeastar zu löschen. JSON ist nicht success=true ! " & SB1.ToString & vbNewLine
-                End If
-                S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
-                S_Fehlermeldung = S_Fehlermeldung & "Responseheader: " & hResponse.Header & vbNewLine
-                S_Fehlermeldung = S_Fehlermeldung & "Response: " & hResponse.BodyStr & vbNewLine
-                S_Fehlermeldung = S_Fehlermeldung & "PostHTTP Fehler: " & vbNewLine
-                S_Fehlermeldung = S_Fehlermeldung & ChilKatHTTP.LastErrorText
-                S_Fehlermeldung = S_Fehlermeldung & "JSONFEHLER: " & ChilkatJSON.LastErrorText & vbNewLine
-                GoTo Fehler
-            End If
+            End SyncLock
             ' The counter is 0, 1 and 2 after passes one to three and reaches 3 on pass four,
             ' which exits here. That makes four successful passes in total.
             If I_Versuchszaehler >= 3 Then

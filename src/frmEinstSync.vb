@@ -482,9 +482,8 @@ Fehler:
                 ' Searches on AdrNr alone, the first field of this index, which lands on the first
                 ' contact of the address. The loop below stops where AdrNr changes.
                 BPAnsprechpartner.KeyFieldCount = 1
-                BPAnsprechpartner.GotoKey()
 
-                If BPAnsprechpartner.RecordCount <= 0 Then
+                If BPAnsprechpartner.GotoKey = False Then
                     MessageBox.Show("Diese Adresse: " & sAdr & " hat keine Ansprechpartner!")
                     Exit Sub
 
@@ -547,7 +546,7 @@ Fehler:
         Next
 
         If DGVFelder.Rows.Count > 0 Then
-            DGVFelder.ScrollToRow(Zeile)
+            DGVFelder.ScrollToRow(DGVFelder.Rows.Count - 1)
             DGVFelder.CurrentRow = DGVFelder.Rows(DGVFelder.Rows.Count - 1)
             DGVFelder.Refresh()
         End If

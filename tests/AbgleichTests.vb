@@ -153,6 +153,35 @@ Public Class AbgleichTests
         CollectionAssert.AreEqual({"Jürgen=1", "Max=2", "Hans=3", "Erika=100000", "=100000", "Anna=100000"}, Rang)
     End Sub
 
+    ''' <summary>
+    ''' Das Hochladen läuft im Hintergrund, während das Hauptfenster die Anlage abfragt (Statusleiste,
+    ''' "Test der Verbindung"): jeder Aufruf sendet seine eigene Anfrage und liest seine eigene Antwort.
+    ''' </summary>
+    <Test>
+    Public Sub Hochladen_und_Abfrage_der_Anlage_zugleich_vermischen_nichts()
+        Telefonanlage_starten()
+        Dim Fehler As New Concurrent.ConcurrentQueue(Of String)
+        Dim Namen = Enumerable.Range(1, 20).Select(Function(i) "Kontakt" & i).ToList
+        Dim Hochladen As New Threading.Thread(
+            Sub()
+                Try
+                    For Each Name In Namen
+                        Fehler.Enqueue(YeastarAPI_Contact_Add(New YeastarAPIContacts_Struktur With {.firstname = Name, .lastname = "Test", .businessnum = "123"}))
+                    Next
+                Catch ex As Exception
+                    Fehler.Enqueue(ex.ToString)
+                End Try
+            End Sub)
+        Assert.AreEqual("", YeastarAPI_Contact_Delete(""))
+        Hochladen.Start()
+        While Hochladen.IsAlive
+            Fehler.Enqueue(YeastarAPI_PBXInformation_Query())
+            Fehler.Enqueue(If(YeastarPBXInfo.devicname = "", "Kein Gerätename", ""))
+        End While
+        CollectionAssert.IsEmpty(Fehler.Where(Function(F) F <> ""))
+        CollectionAssert.AreEquivalent(Namen, Anlage())
+    End Sub
+
     <Test>
     Public Sub Abbruch_haelt_Schritt1_an()
         FBSetProgrammParameter("BPLTZDATUM", FBProgramParameterType.DATE, #12/15/2026 10:00:00 AM#, "APPPARAMETER", Nothing)

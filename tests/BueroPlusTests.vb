@@ -127,6 +127,15 @@ Public Class BueroPlusTests
         StringAssert.Contains("--- Variante angepasst: A100-M", Log)
         StringAssert.DoesNotContain("A100-S", Log)
         StringAssert.Contains("Beim Artikel: B200 wurde im Feld ArtNrAMV der vorhandene (falsche) Wert entfernt.", Log)
+
+        ' Ein Fehler mitten in der Prüfung (hier: eine freigeschaltete Variante ohne Feld) wird gemeldet.
+        mdlBPNext.BPAnzahl_freigeschalteter_Artikelvarianten += 1
+        Try
+            Texte = Meldungen(Sub() Seite.CmdAusführen.PerformClick(), DialogResult.Yes, DialogResult.Yes)
+        Finally
+            mdlBPNext.BPAnzahl_freigeschalteter_Artikelvarianten -= 1
+        End Try
+        Assert.AreEqual("Die Prüfung wurde beim Artikel A100 abgebrochen: 'VgbAusPVar4' ist nicht vorhanden.", Texte(2))
     End Sub
 
     <Test>

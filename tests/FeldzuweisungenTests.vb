@@ -146,7 +146,29 @@ Public Class FeldzuweisungenTests
         Assert.IsTrue(Warten(Function() Seite.ComboVorschauDemoNr.BackColor = Color.LightGreen), "Der gefundene Ansprechpartner wird nicht geladen.")
         Zeile_waehlen(Seite, "FIRSTNAME")
         Assert.AreEqual("Anna", Seite.LblVorschau.Text)
+
+        ' Sabine Grün (ID 7), die einzige Ansprechpartnerin der Adresse 10003, zieht zu 10098 um.
+        Umziehen(7, "10098")
+        Try
+            CollectionAssert.AreEqual({"Diese Adresse: 10003 hat keine Ansprechpartner!"},
+                                      Meldungen(Sub() Assert.AreEqual("", Dialog_ausfuellen(Sub() Seite.CmdSearchID.PerformClick(), "10003"))))
+        Finally
+            Umziehen(7, "10003")
+        End Try
+        CollectionAssert.AreEqual({"4 - 10001:Hans Schmidt", "5 - 10001:Anna Weber"}, Seite.ComboVorschauDemoNr.Items)
         Schliessen()
+    End Sub
+
+    ''' <summary>Trägt beim Ansprechpartner ID im büro+ Stand-in eine andere Adressnummer ein.</summary>
+    Private Sub Umziehen(ID As Integer, AdrNr As String)
+        Dim DS = BPapp.DataSetInfos.Item("ANSPRECHPARTNER").CreateDataSet
+        DS.Indices.Item("ID").Select()
+        DS.SetKey()
+        DS.Fields.Item("ID").AsInteger = ID
+        Assert.IsTrue(DS.GotoKey)
+        DS.Edit()
+        DS.Fields.Item("AdrNr").AsString = AdrNr
+        DS.Post()
     End Sub
 
     ''' <summary>Ansprechpartner 3 hat keinen Vornamen: das Pflichtfeld FIRSTNAME bleibt leer.</summary>

@@ -433,6 +433,11 @@ Namespace BpNT
             DSInfo.Stand += 1
         End Sub
 
+        ''' <summary>Verwirft die Änderungen seit Edit.</summary>
+        Public Sub Cancel()
+            Puffer = Nothing
+        End Sub
+
         ''' <summary>Meldet eine Feldliste "Name:Typ,..." an (Typ STRING/TEXT, INTEGER oder anderes = Wert).</summary>
         Public Function AcquireFieldList(Liste As String) As Integer
             FeldListen.Add(Liste.Split(","c).Select(Function(T) T.Trim).ToArray)
