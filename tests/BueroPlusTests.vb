@@ -22,14 +22,9 @@ Public Class BueroPlusTests
         Next
     End Sub
 
-    ''' <summary>Ein Satz der Tabelle über einen eigenen Satzzeiger (zeigt gebuchte Änderungen).</summary>
+    ''' <summary>Der Artikel mit der Nummer ArtNr.</summary>
     Private Function Artikel(ArtNr As String) As BpNT.AutoDataSet
-        Dim DS = BPapp.DataSetInfos.Item("ARTIKEL").CreateDataSet
-        DS.Indices.Item("Nr").Select()
-        DS.SetKey()
-        DS.Fields.Item("ArtNr").AsString = ArtNr
-        Assert.IsTrue(DS.GotoKey, "Artikel " & ArtNr & " fehlt.")
-        Return DS
+        Return BP_Satz("ARTIKEL", "Nr", "ArtNr", ArtNr)
     End Function
 
     <Test>

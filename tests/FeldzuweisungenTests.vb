@@ -161,11 +161,7 @@ Public Class FeldzuweisungenTests
 
     ''' <summary>Trägt beim Ansprechpartner ID im büro+ Stand-in eine andere Adressnummer ein.</summary>
     Private Sub Umziehen(ID As Integer, AdrNr As String)
-        Dim DS = BPapp.DataSetInfos.Item("ANSPRECHPARTNER").CreateDataSet
-        DS.Indices.Item("ID").Select()
-        DS.SetKey()
-        DS.Fields.Item("ID").AsInteger = ID
-        Assert.IsTrue(DS.GotoKey)
+        Dim DS = BP_Satz("ANSPRECHPARTNER", "ID", "ID", ID.ToString)
         DS.Edit()
         DS.Fields.Item("AdrNr").AsString = AdrNr
         DS.Post()

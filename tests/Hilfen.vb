@@ -168,6 +168,16 @@ Friend Module Hilfen
         End Try
     End Sub
 
+    ''' <summary>Der Satz einer büro+ Tabelle über einen eigenen Satzzeiger (zeigt gebuchte Änderungen).</summary>
+    Public Function BP_Satz(Tabelle As String, Index As String, Feld As String, Wert As String) As BpNT.AutoDataSet
+        Dim DS = BPapp.DataSetInfos.Item(Tabelle).CreateDataSet
+        DS.Indices.Item(Index).Select()
+        DS.SetKey()
+        DS.Fields.Item(Feld).AsString = Wert
+        Assert.IsTrue(DS.GotoKey, Tabelle & ": " & Wert & " fehlt.")
+        Return DS
+    End Function
+
     Public Sub Programm_starten()
         If Formulare.FrmHauptForm.Visible Then Exit Sub
         Assert.IsFalse(Formulare.FrmSplashScreen.Visible, "Ein früherer Start ist nicht durchgelaufen.")
