@@ -125,7 +125,7 @@ Public Class FrmAbgleich
         Sql = "Select Feldname,Feldzuweisung from Feldzuweisungen;"
         ' The field assignments stay in FBDataset table "Feldzuweisungen" and are read again for
         ' every contact below. The later passes put table "N_Kontakte" into the same dataset.
-        FBFillDataset("Feldzuweisungen", 15, "", Sql, "", Nothing, Nothing)
+        FBFillDataset("Feldzuweisungen", FBDataAdapter_Feldzuweisungen, "", Sql, "", Nothing, Nothing)
         ' ------------------------------------------
 
 
@@ -356,7 +356,7 @@ Public Class FrmAbgleich
         Sql = "SELECT N_KONTAKTE.BPADRNR FROM N_KONTAKTE;"
         ' Only BPADRNR is needed. The table is read after the delete, so removed contacts are not
         ' looked up, and all four passes walk this same table.
-        FBFillDataset("N_Kontakte", 16, "", Sql, "", Nothing, Nothing)
+        FBFillDataset("N_Kontakte", FBDataAdapter_NKontakte, "", Sql, "", Nothing, Nothing)
         listKontakteABGELESEN.Clear()
         Rekordzähler = 0
         AnzahlKontakte = FBDataset.Tables("N_Kontakte").Rows.Count
@@ -1136,7 +1136,7 @@ Fehlerpunkt:
         ' Datensätze sortieren'
         ' --------------------
         Sql = "SELECT " & """" & "id" & """" & " FROM N_KONTAKTE where stdkz=1 ORDER BY N_KONTAKTE.LTZGESAMT DESC;"
-        FBFillDataset("N_Kontakte", 16, "", Sql, "", Nothing, Nothing)
+        FBFillDataset("N_Kontakte", FBDataAdapter_NKontakte, "", Sql, "", Nothing, Nothing)
         For Each Zeile As DataRow In FBDataset.Tables("N_Kontakte").Rows
             ' The quoted "id" is case-sensitive in Firebird, so the column must be named in lower
             ' case. Zeile.Item("ID") still finds it because DataRow lookup falls back to a
@@ -1151,7 +1151,7 @@ Fehlerpunkt:
         ' and 1200 standard contacts, Sortierung ends at 1201 and this block is skipped.
         If Sortierung < MaxKontakte Then
             Sql = "SELECT " & """" & "id" & """" & " FROM N_KONTAKTE where stdkz=0 ORDER BY N_KONTAKTE.LTZGESAMT DESC;"
-            FBFillDataset("N_Kontakte", 16, "", Sql, "", Nothing, Nothing)
+            FBFillDataset("N_Kontakte", FBDataAdapter_NKontakte, "", Sql, "", Nothing, Nothing)
             For Each Zeile As DataRow In FBDataset.Tables("N_Kontakte").Rows
                 Sql = "Update n_kontakte set sort=" & Sortierung.ToString & " where n_kontakte." & """" & "id" & """" & " = " & Zeile.Item("ID").ToString & ";"
                 FBExecuteSQLNonQuery(Sql, Nothing, "")
@@ -1163,7 +1163,7 @@ Fehlerpunkt:
         ' Untermenge aus der Tabelle lesen - kommen vom Körper wieder rein
         ' --------------------
         Sql = "SELECT first " & MaxKontakte - 1 & " * FROM N_KONTAKTE ORDER BY N_KONTAKTE.SORT ASC;"
-        FBFillDataset("N_Kontakte", 16, "", Sql, "", Nothing, Nothing)
+        FBFillDataset("N_Kontakte", FBDataAdapter_NKontakte, "", Sql, "", Nothing, Nothing)
 
         ' Steuerung wenn keine Daten vorhanden sind'
         ' --------------------

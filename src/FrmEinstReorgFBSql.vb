@@ -74,7 +74,7 @@ Public Class FrmEinstReorgFBSql
         End If
 
         ' The result lands in FBDataset as the table "SHOWTABLES", which the loop below reads.
-        FBFillDataset("SHOWTABLES", 13, "", "SELECT RDB$RELATION_NAME FROM RDB$RELATIONS", "", FBDataBaseConnection_for_Reorg, Nothing)
+        FBFillDataset("SHOWTABLES", FBDataAdapter_ShowTables, "", "SELECT RDB$RELATION_NAME FROM RDB$RELATIONS", "", FBDataBaseConnection_for_Reorg, Nothing)
 
         For Each drv As DataRow In FBDataset.Tables("SHOWTABLES").Rows
 

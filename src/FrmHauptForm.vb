@@ -89,10 +89,7 @@ Public Class FrmHauptForm
                 .CheckforFull = True
                 .URL_PHP_BETA = ""
 
-                ' This installed version number also appears in the manual check below. Both
-                ' places must change together, or the two checks compare against different
-                ' versions.
-                .CurrentFullVersion = 1003
+                .CurrentFullVersion = InterneProgrammVersionNummerKurz
 
                 .URL_PHP_FULL = "https://updates.vendor.example/Dateien/V5/" & mdlVerschlüsselung.CSProgrammName & "/" & mdlVerschlüsselung.CSProgrammName & ".php"
                 .ChangeURLPath = "https://updates.vendor.example/Dateien/V5/" & mdlVerschlüsselung.CSProgrammName & "/" & mdlVerschlüsselung.CSProgrammName & "Change.txt"
@@ -356,12 +353,12 @@ Public Class FrmHauptForm
             .Silent = False
 
             If IsIde() Then
-                MessageBox.Show("Bei der ISIDE Version wird immer eine neue Version gefunden: Aktuelle Version: " & (1003).ToString)
-                ' In the IDE the version is reported as 1001, below 1003, so the checker always
-                ' has a newer version to offer.
+                MessageBox.Show("Bei der ISIDE Version wird immer eine neue Version gefunden: Aktuelle Version: " & InterneProgrammVersionNummerKurz.ToString)
+                ' In the IDE the version is reported as 1001, below the installed version, so the
+                ' checker always has a newer version to offer.
                 .CurrentFullVersion = 1001
             Else
-                .CurrentFullVersion = 1003
+                .CurrentFullVersion = InterneProgrammVersionNummerKurz
             End If
         End With
 

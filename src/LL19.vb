@@ -119,7 +119,7 @@ Module LL19
     Public Function GetBenötigteZuweisungsVariablen(Zieltabellen As List(Of String), Variablen As List(Of String), UpOrDown As String, Feldname As String, Protokollieren As Boolean, FBVerbindung As FirebirdSql.Data.FirebirdClient.FbConnection) As List(Of String)
         If Variablen Is Nothing Then Variablen = New List(Of String)
         ' Eigene Tabelle im FBDataset: "Feldzuweisungen" hält der Aufrufer (FrmAbgleich) gerade
-        If Not FBFillDataset("LL_USEDIDENTIFIERS", 17, "", "Select ZIELTABELLE,UPORDOWN,FELDNAME,USEDIDENTIFIERS from FELDZUWEISUNGEN;", "", FBVerbindung, Nothing) Then Return Variablen
+        If Not FBFillDataset("LL_USEDIDENTIFIERS", FBDataAdapter_UsedIdentifiers, "", "Select ZIELTABELLE,UPORDOWN,FELDNAME,USEDIDENTIFIERS from FELDZUWEISUNGEN;", "", FBVerbindung, Nothing) Then Return Variablen
         For Each Zeile As DataRow In FBDataset.Tables("LL_USEDIDENTIFIERS").Rows
             If Not Zieltabellen.Contains(StringNOTDBNull(Zeile("ZIELTABELLE"), ""), StringComparer.OrdinalIgnoreCase) Then Continue For
             If UpOrDown <> "" AndAlso StringNOTDBNull(Zeile("UPORDOWN"), "").ToUpper <> UpOrDown.ToUpper Then Continue For

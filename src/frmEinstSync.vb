@@ -223,7 +223,7 @@ Fehler:
 
         strSQL = strSQL & " and invisible=0 "
         strSQL = strSQL & " order by feldname;"
-        FBFillDataset("FELDZUWEISUNGEN", 14, "", strSQL, "", Nothing, Nothing)
+        FBFillDataset("FELDZUWEISUNGEN", FBDataAdapter_Feldzuweisungen_UPLOAD, "", strSQL, "", Nothing, Nothing)
         HashSpaltenindex = Formular_DGVFuellen(Nothing, "")
 
 

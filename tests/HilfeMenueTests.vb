@@ -68,7 +68,7 @@ Public Class HilfeMenueTests
             .URL_PHP_BETA = ""
             .URL_PHP_FULL = If(MitVersion, Adresse & "/Dateien/V5/YeastarBP/YeastarBP.php", "")
             .ChangeURLPath = Adresse & "/Dateien/V5/YeastarBP/YeastarBPChange.txt"
-            .CurrentFullVersion = If(MitVersion, 1003, 0)
+            .CurrentFullVersion = If(MitVersion, InterneProgrammVersionNummerKurz, 0)
             .Silent = Silent
         End With
         Dim Checker As New FrmCheckforUpdates
