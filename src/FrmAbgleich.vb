@@ -772,7 +772,7 @@ Abbruch:
                 ' Value may not exceed Maximum, so it is clamped while the label still shows the
                 ' raw numbers. Example: Counter 120 with Rekordanzahl 100 puts the bar at 100 and
                 ' the label at "120 / 100".
-                If CInt(f.Counter) > CInt(f.Rekordanzahl) Then
+                If f.Counter > f.Rekordanzahl Then
                     Me.PBarFortschritt.Value = f.Rekordanzahl
                 Else
                     Me.PBarFortschritt.Value = f.Counter
@@ -1010,7 +1010,7 @@ Fehlerpunkt:
                 ' Fortschrittsanzeige bei etwas das mehr als 3 Sekunden braucht
                 Me.PBarFortschritt.Minimum = 0
                 Me.PBarFortschritt.Maximum = f.Rekordanzahl
-                If CInt(f.Counter) > CInt(f.Rekordanzahl) Then
+                If f.Counter > f.Rekordanzahl Then
                     Me.PBarFortschritt.Value = f.Rekordanzahl
                 Else
                     Me.PBarFortschritt.Value = f.Counter

@@ -221,7 +221,7 @@ Module MdlYeastarAPI
         ' serves calls until 10:28, and the first call after that logs in again. An empty string
         ' is returned both here and after a fresh login, so callers read the token from
         ' YeastarToken, not from the return value.
-        If CBool(YeastarToken <> "") And DateAdd(DateInterval.Minute, 28, YeastarTokenErhaltenZeit) > Now() Then
+        If YeastarToken <> "" And DateAdd(DateInterval.Minute, 28, YeastarTokenErhaltenZeit) > Now() Then
             Return ""
             Exit Function
         End If
@@ -283,7 +283,7 @@ Module MdlYeastarAPI
             Dim resp As HttpResponse = ChilKatHTTP.PostJson3(Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & "/api/v2.0.0/login", "application/json", ChilkatJSON)
 
             'Fehler Prüfung.... 
-            If CBool(ChilKatHTTP.LastMethodSuccess <> True) Then
+            If ChilKatHTTP.LastMethodSuccess <> True Then
                 'Fehler beim Verbindungsaufbau
                 Fehler_YeastarAPI_GetToken = "!Ein Fehler ist aufgetreten beim Versuch einen Zugriffstoken der von der Telefonanlage zu erhalten: " & vbNewLine
                 Fehler_YeastarAPI_GetToken &= "Adresse: " & Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & vbNewLine
@@ -298,7 +298,7 @@ Module MdlYeastarAPI
 
 
             'Anfrage erfolgreich?
-            If CBool(resp.StatusCode <> 200) Then
+            If resp.StatusCode <> 200 Then
                 'Fehler bei der Anfrage
                 Fehler_YeastarAPI_GetToken = "!Ein Fehler ist aufgetreten beim Versuch einen Zugriffstoken der von der Telefonanlage zu erhalten der Statuscode ist nicht 200 sondern:" & resp.StatusCode.ToString & vbNewLine
                 Fehler_YeastarAPI_GetToken &= "Adresse: " & Yeastar_HTTP_Adresse & ":" & Yeastar_HTTP_Port & vbNewLine
@@ -335,7 +335,7 @@ Module MdlYeastarAPI
 
             ' Only the exact status text "Success" counts. HTTP 200 alone is not enough, because the
             ' phone system reports its error codes inside the body.
-            If CBool(ChilkatJSON.StringOf("status") <> "Success") Then
+            If ChilkatJSON.StringOf("status") <> "Success" Then
                 Fehler_YeastarAPI_GetToken = "!Es gab einen Fehler beim Versuch einen Token von der Telefonanlage zu bekommen: " & RueckgabewertJSONAbfragen.ToString & vbNewLine
                 ' The hint for 20003 is added whenever that digit sequence appears anywhere in the
                 ' body text, not only in an error code field.
@@ -446,7 +446,7 @@ Fehler:
         ' YeastarAPI_GetToken returns an empty string on success and an error text otherwise. Any
         ' non-empty text is treated as failure and appended to the message, while the request
         ' itself uses YeastarToken.
-        If Not CBool(Token <> "") = False Then
+        If Token <> "" Then
             Fehler = "YeastarAPI_Contact_Query: Es konnte kein Token erkannt werden - Prüfen Sie den Zugriff." & vbNewLine & Token
             GoTo Fehler
         End If
@@ -465,7 +465,7 @@ Fehler:
             Dim resp As HttpResponse = ChilKatHTTP.PostJson3(Abfrageadresse & "?token=" & YeastarToken, "application/json;charset=utf-8", ChilkatJSON)
 
             'Fehler Prüfung.... 
-            If CBool(ChilKatHTTP.LastMethodSuccess <> True) Then
+            If ChilKatHTTP.LastMethodSuccess <> True Then
                 'Fehler beim Verbindungsaufbau
                 Fehler = "!Ein Fehler ist aufgetreten beim Versuch die Versionsinformationen aus der Yeastar auszulesen " & vbNewLine
                 Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
@@ -480,7 +480,7 @@ Fehler:
 
 
             'Anfrage erfolgreich?
-            If CBool(resp.StatusCode <> 200) Then
+            If resp.StatusCode <> 200 Then
                 'Fehler bei der Anfrage
                 Fehler = "!Ein Fehler ist aufgetreten beim Versuch die Versionsinformationen aus der Yeastar auszulesen. Der Statuscode ist nicht 200 sondern:" & resp.StatusCode.ToString & vbNewLine
                 Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
@@ -511,7 +511,7 @@ Fehler:
                 GoTo Fehler
             End Try
 
-            If CBool(ChilkatJSON.StringOf("status") <> "Success") Then
+            If ChilkatJSON.StringOf("status") <> "Success" Then
                 Fehler = "!Es gab einen Fehler beim Versuch die Versionsinformationen aus der Telefonanlage auszulesen: " & RueckgabewertJSONAbfragen.ToString & vbNewLine
                 Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
                 Fehler &= "Responseheader: " & resp.Header & vbNewLine
@@ -582,7 +582,7 @@ Fehler:
         Dim Token As String = YeastarAPI_GetToken()
         ' As in the other queries, any non-empty return from YeastarAPI_GetToken is an error text
         ' and ends the call here.
-        If Not CBool(Token <> "") = False Then
+        If Token <> "" Then
             Fehler = "YeastarAPI_Call_Query: Es konnte kein Token erkannt werden - Prüfen Sie den Zugriff." & vbNewLine & Token
             GoTo Fehler
         End If
@@ -609,7 +609,7 @@ Fehler:
             Dim resp As HttpResponse = ChilKatHTTP.PostJson3(Abfrageadresse & "?token=" & YeastarToken, "application/json;charset=utf-8", ChilkatJSON)
 
             'Fehler Prüfung.... 
-            If CBool(ChilKatHTTP.LastMethodSuccess <> True) Then
+            If ChilKatHTTP.LastMethodSuccess <> True Then
                 'Fehler beim Verbindungsaufbau
                 Fehler = "!Ein Fehler ist aufgetreten beim Versuch die Statistik aus der Yeastar auszulesen " & vbNewLine
                 If INorOUT = YeastarCallQueryEnum.inbound Then
@@ -629,7 +629,7 @@ Fehler:
 
 
             'Anfrage erfolgreich?
-            If CBool(resp.StatusCode <> 200) Then
+            If resp.StatusCode <> 200 Then
                 'Fehler bei der Anfrage
                 Fehler = "!Ein Fehler ist aufgetreten beim Versuch die Statistik aus der Yeastar auszulesen. Der Statuscode ist nicht 200 sondern:" & resp.StatusCode.ToString & vbNewLine
                 If INorOUT = YeastarCallQueryEnum.inbound Then
@@ -673,7 +673,7 @@ Fehler:
                 GoTo Fehler
             End Try
 
-            If CBool(ChilkatJSON.StringOf("status") <> "Success") Then
+            If ChilkatJSON.StringOf("status") <> "Success" Then
                 Fehler = "!Es gab einen Fehler beim Versuch die Statistik aus der Telefonanlage auszulesen: " & RueckgabewertJSONAbfragen.ToString & vbNewLine
                 If INorOUT = YeastarCallQueryEnum.inbound Then
                     Fehler &= "eingehende Gespräche sollten untersucht werden." & vbNewLine
@@ -733,7 +733,7 @@ Anfang:
         ' The token check sits after Anfang, so every retry checks the token again and logs in
         ' again once the 28-minute window has passed.
         Dim Token As String = YeastarAPI_GetToken()
-        If Not CBool(Token <> "") = False Then
+        If Token <> "" Then
             Fehler = "YeastarAPI_CDR_DOWNLOAD: Es konnte kein Token erkannt werden - Prüfen Sie den Zugriff." & vbNewLine & Token
             GoTo Fehler
         End If
@@ -761,7 +761,7 @@ Anfang:
                 ' including the token check. At most four get_random requests are sent before the
                 ' checks below handle the last one.
                 ErneuterVersuch += 1
-                If CBool(ErneuterVersuch < 4) Then
+                If ErneuterVersuch < 4 Then
                     ChilKatHTTP.Dispose()
                     ' The new instance goes into the same shared ChilKatHTTP field, so every later
                     ' request uses it. Settings made on the disposed instance are not carried over.
@@ -775,7 +775,7 @@ Anfang:
 Negativer_Abstand:
 
             'Fehler Prüfung.... 
-            If CBool(ChilKatHTTP.LastMethodSuccess <> True) Then
+            If ChilKatHTTP.LastMethodSuccess <> True Then
                 'Fehler beim Verbindungsaufbau
                 Fehler = "!Ein Fehler ist aufgetreten beim Versuch einen CDR Downloadlink aus der Yeastar zu bekommen " & vbNewLine
                 Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
@@ -790,7 +790,7 @@ Negativer_Abstand:
 
 
             'Anfrage erfolgreich?
-            If CBool(resp.StatusCode <> 200) Then
+            If resp.StatusCode <> 200 Then
                 'Fehler bei der Anfrage
                 Fehler = "!Ein Fehler ist aufgetreten beim Versuch einen CDR Downloadlink aus der Yeastar zu bekommen. Der Statuscode ist nicht 200 sondern:" & resp.StatusCode.ToString & vbNewLine
 
@@ -826,7 +826,7 @@ Negativer_Abstand:
                 GoTo Fehler
             End Try
 
-            If CBool(ChilkatJSON.StringOf("status") <> "Success") Then
+            If ChilkatJSON.StringOf("status") <> "Success" Then
                 Fehler = "!Es gab einen Fehler beim Versuch einen CDR Downloadlink  auszulesen: " & RueckgabewertJSONAbfragen.ToString & vbNewLine
 
                 Fehler &= "Adresse: " & Abfrageadresse & vbNewLine
@@ -848,8 +848,8 @@ Negativer_Abstand:
             ' The times contain a space between date and time, which is encoded as %20 for the query
             ' string. For example, "yyyy-MM-dd HH:mm:ss" becomes "yyyy-MM-dd%20HH:mm:ss". No other
             ' character is encoded.
-            If CBool(aktuellenStarttime.Contains(" ")) Then aktuellenStarttime = aktuellenStarttime.Replace(" ", "%20")
-            If CBool(aktuellenEndtime.Contains(" ")) Then aktuellenEndtime = aktuellenEndtime.Replace(" ", "%20")
+            If aktuellenStarttime.Contains(" ") Then aktuellenStarttime = aktuellenStarttime.Replace(" ", "%20")
+            If aktuellenEndtime.Contains(" ") Then aktuellenEndtime = aktuellenEndtime.Replace(" ", "%20")
 
             'Neueste Informationen zum Herunterladen von der Telefonanlage CDR Datei abrufen
             '/api/v2.0.0/cdr/download?number=all&starttime=2021-06-01%2011:08:20&endtime=2021-06-24%2011:08:20&token=<token>&random=<random>

@@ -196,7 +196,7 @@ Module MdlYeastarAPI_Contacts
             Protokoll.WriteEntry("LastMethodSuccess beim Absenden des API Befehls hat keine Fehler gebracht. Der Statuscode ist: " & hResponse.StatusCode.ToString, 10)
 
             ' ==> Statust prüfen
-            If hResponse.StatusCode = 200 = False Then
+            If hResponse.StatusCode <> 200 Then
                 ' Bei einem Fehler wird immer der Statuscode 400 verwendet ansonsten ist rückstatus 200 und alles ok!
                 S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch einen Firmenkontakt in der Telefonanlage anzulegen. Der Statuscode ist nicht 200 sondern:" & hResponse.StatusCode.ToString & vbNewLine
                 ' These are the same field checks as for a failed request, in the same order.
@@ -570,7 +570,7 @@ Fehler:
             End If
 
             ' ==> Statust prüfen
-            If hResponse.StatusCode = 200 = False Then
+            If hResponse.StatusCode <> 200 Then
                 ' Bei einem Fehler wird immer der Statuscode 400 verwendet ansonsten ist rückstatus 200 und alles ok!
                 S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch die Kontakte aus der Yeastar auszulesen. Der Statuscode ist nicht 200 sondern:" & hResponse.StatusCode.ToString & vbNewLine
                 S_Fehlermeldung = S_Fehlermeldung & "Adresse: " & Adresse & vbNewLine
@@ -745,7 +745,7 @@ Fehler:
                 End If
 
                 ' ==> Statust prüfen
-                If hResponse.StatusCode = 200 = False Then
+                If hResponse.StatusCode <> 200 Then
                     ' Bei einem Fehler wird immer der Statuscode 400 verwendet ansonsten ist rückstatus 200 und alles ok!
                     If ID = "all" Then
                         S_Fehlermeldung = "!" & "Ein Fehler ist aufgetreten beim Versuch alle Kontakte in der Yeastar zu löschen. Der Statuscode ist nicht 200 sondern:" & hResponse.StatusCode.ToString & vbNewLine
