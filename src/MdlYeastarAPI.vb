@@ -435,19 +435,18 @@ Fehler:
     Public Function YeastarAPI_PBXInformation_Query() As String
         Dim RueckgabewertJSONAbfragen As New Chilkat.StringBuilder
         Dim Fehler As String
-        Dim hshRueckgabeZellenWerte As New Hashtable
 
 
         'Punkt 1 Token Prüfen/holen
         '**********************
         Dim Yeastar_HTTP_Adresse As String = FBHashGetProgrammParameter("Yeastaradresse", FBProgramParameterType.STRING).ToString '
         Dim Yeastar_HTTP_Port As String = FBHashGetProgrammParameter("YeastarPort", FBProgramParameterType.STRING).ToString '
-        Dim Token As String = YeastarAPI_GetToken()
+        Dim TokenFehler As String = YeastarAPI_GetToken()
         ' YeastarAPI_GetToken returns an empty string on success and an error text otherwise. Any
         ' non-empty text is treated as failure and appended to the message, while the request
         ' itself uses YeastarToken.
-        If Token <> "" Then
-            Fehler = "YeastarAPI_Contact_Query: Es konnte kein Token erkannt werden - Prüfen Sie den Zugriff." & vbNewLine & Token
+        If TokenFehler <> "" Then
+            Fehler = "YeastarAPI_Contact_Query: Es konnte kein Token erkannt werden - Prüfen Sie den Zugriff." & vbNewLine & TokenFehler
             GoTo Fehler
         End If
         '**********************
@@ -579,11 +578,11 @@ Fehler:
         '**********************
         Dim Yeastar_HTTP_Adresse As String = FBHashGetProgrammParameter("Yeastaradresse", FBProgramParameterType.STRING).ToString '
         Dim Yeastar_HTTP_Port As String = FBHashGetProgrammParameter("YeastarPort", FBProgramParameterType.STRING).ToString '
-        Dim Token As String = YeastarAPI_GetToken()
+        Dim TokenFehler As String = YeastarAPI_GetToken()
         ' As in the other queries, any non-empty return from YeastarAPI_GetToken is an error text
         ' and ends the call here.
-        If Token <> "" Then
-            Fehler = "YeastarAPI_Call_Query: Es konnte kein Token erkannt werden - Prüfen Sie den Zugriff." & vbNewLine & Token
+        If TokenFehler <> "" Then
+            Fehler = "YeastarAPI_Call_Query: Es konnte kein Token erkannt werden - Prüfen Sie den Zugriff." & vbNewLine & TokenFehler
             GoTo Fehler
         End If
         '**********************
@@ -732,9 +731,9 @@ Anfang:
 
         ' The token check sits after Anfang, so every retry checks the token again and logs in
         ' again once the 28-minute window has passed.
-        Dim Token As String = YeastarAPI_GetToken()
-        If Token <> "" Then
-            Fehler = "YeastarAPI_CDR_DOWNLOAD: Es konnte kein Token erkannt werden - Prüfen Sie den Zugriff." & vbNewLine & Token
+        Dim TokenFehler As String = YeastarAPI_GetToken()
+        If TokenFehler <> "" Then
+            Fehler = "YeastarAPI_CDR_DOWNLOAD: Es konnte kein Token erkannt werden - Prüfen Sie den Zugriff." & vbNewLine & TokenFehler
             GoTo Fehler
         End If
         '**********************
@@ -754,7 +753,7 @@ Anfang:
             Dim resp As HttpResponse = ChilKatHTTP.PostJson3(Abfrageadresse & "?token=" & YeastarToken, "application/json;charset=utf-8", ChilkatJSON)
 
             If Not IsNothing(resp) Then
-                GoTo Negativer_Abstand
+                GoTo Antwort_Pruefen
             Else
                 ' A missing response object counts as a failed attempt. Below four counted failures,
                 ' the shared client is disposed and replaced, and everything from Anfang runs again,
@@ -768,11 +767,11 @@ Anfang:
                     ChilKatHTTP = New Chilkat.Http
                     GoTo Anfang
                 End If
-                GoTo Negativer_Abstand
+                GoTo Antwort_Pruefen
             End If
 
 ' Both paths meet here. After four missing responses, the checks below report the last attempt.
-Negativer_Abstand:
+Antwort_Pruefen:
 
             'Fehler Prüfung.... 
             If ChilKatHTTP.LastMethodSuccess <> True Then
@@ -859,10 +858,10 @@ Negativer_Abstand:
             '***Datei laden
             ' Download writes the response to Zieldateiname, and the Boolean only reports whether it
             ' succeeded.
-            Dim Token_von_YeastarDatei As Boolean = ChilKatHTTP.Download(Downloadlink, Zieldateiname)
+            Dim DownloadErfolgreich As Boolean = ChilKatHTTP.Download(Downloadlink, Zieldateiname)
 
             '**Fehlerauswertung
-            If Not Token_von_YeastarDatei Then
+            If Not DownloadErfolgreich Then
                 Fehler = "!Es gab einen Fehler beim Versuch die CDR Datei zu laden" & vbNewLine
                 Fehler &= "Adresse: " & Downloadadresse & vbNewLine
                 Fehler &= ChilKatHTTP.LastErrorText

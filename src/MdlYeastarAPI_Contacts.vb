@@ -41,7 +41,7 @@ Module MdlYeastarAPI_Contacts
         Dim S_Fehlermeldung As String '  Rückgabe des Funktions, enthält im Fehlerfall den Fehlertext           
         Dim SB1 As New Chilkat.StringBuilder ' Stringbuilder zum empfang der HTTP Response
         Dim hResponse As Chilkat.HttpResponse ' HTTP Response zum Empfang der Antowrt vom Web
-        Dim YToken As String ' Token vom Yeastar
+        Dim TokenFehler As String ' Fehlertext der Tokenabfrage (leer, wenn das Token vorliegt)
         Dim Adresse As String ' Senderadresse (URL)
 
         ' ===> Yeastaradresse aus dem Hashe ziehen
@@ -49,12 +49,12 @@ Module MdlYeastarAPI_Contacts
         Dim YeastarPort As String = FBHashGetProgrammParameter("YeastarPort", FBProgramParameterType.STRING).ToString
 
         ' ===> PCX Login ausführen um das Token zu erhalten
-        YToken = YeastarAPI_GetToken()
+        TokenFehler = YeastarAPI_GetToken()
         ' YeastarAPI_GetToken returns an empty string on success and error text otherwise, and
         ' that text is appended to this message. The token itself is taken from YeastarToken when
         ' the address is built.
-        If YToken <> "" Then
-            S_Fehlermeldung = "YeastarAPI_Contact_Add: Es konnte kein Token erkannt werden - Prüfen Sie den Zugriff." & vbNewLine & YToken
+        If TokenFehler <> "" Then
+            S_Fehlermeldung = "YeastarAPI_Contact_Add: Es konnte kein Token erkannt werden - Prüfen Sie den Zugriff." & vbNewLine & TokenFehler
             GoTo Fehler
         End If
 
@@ -517,9 +517,9 @@ Fehler:
         Dim S_Fehlermeldung As String '  Rückgabe des Funktion, enthält im Fehlerfall den Fehlertext          
         Dim SB1 As New Chilkat.StringBuilder ' Stringbuilder zum empfang der HTTP Response
         Dim hResponse As Chilkat.HttpResponse ' HTTP Response zum Empfang der Antwort vom Web
-        Dim YToken As String ' Token vom Yeastar
+        Dim TokenFehler As String ' Fehlertext der Tokenabfrage (leer, wenn das Token vorliegt)
         Dim Adresse As String ' Senderadresse (URL)
-        Dim HTProgramm As New Hashtable
+        Dim HTKontakt As New Hashtable
         Dim I As Integer
         Dim I_Anzahl_Kontakte As Integer
 
@@ -529,9 +529,9 @@ Fehler:
         Dim YeastarPort As String = FBHashGetProgrammParameter("YeastarPort", FBProgramParameterType.STRING).ToString
 
         ' ===> PCX Login ausführen um das Token zu erhalten
-        YToken = YeastarAPI_GetToken()
-        If YToken <> "" Then
-            S_Fehlermeldung = "YeastarAPI_Contact_Query: Es konnte kein Token erkannt werden - Prüfen Sie den Zugriff." & vbNewLine & YToken
+        TokenFehler = YeastarAPI_GetToken()
+        If TokenFehler <> "" Then
+            S_Fehlermeldung = "YeastarAPI_Contact_Query: Es konnte kein Token erkannt werden - Prüfen Sie den Zugriff." & vbNewLine & TokenFehler
             GoTo Fehler
         End If
 
@@ -628,32 +628,32 @@ Fehler:
                 While I < I_Anzahl_Kontakte
                     ' Hashtable.Add throws on a key that already exists, so the table has to be
                     ' cleared for every contact.
-                    HTProgramm.Clear()
+                    HTKontakt.Clear()
                     ChilkatJSON.I = I
                     ' YID takes the contact id from the phone system. It is the same id that the query
                     ' and delete requests send as "id".
-                    HTProgramm.Add("YID", ChilkatJSON.StringOf("companycontacts[i].id"))
-                    HTProgramm.Add("firstname", ChilkatJSON.StringOf("companycontacts[i].firstname"))
-                    HTProgramm.Add("lastname", ChilkatJSON.StringOf("companycontacts[i].lastname"))
-                    HTProgramm.Add("email", ChilkatJSON.StringOf("companycontacts[i].email"))
-                    HTProgramm.Add("company", ChilkatJSON.StringOf("companycontacts[i].company"))
-                    HTProgramm.Add("businessnum", ChilkatJSON.StringOf("companycontacts[i].businessnum"))
-                    HTProgramm.Add("businessnum2", ChilkatJSON.StringOf("companycontacts[i].businessnum2"))
-                    HTProgramm.Add("businessfax", ChilkatJSON.StringOf("companycontacts[i].businessfax"))
-                    HTProgramm.Add("mobile", ChilkatJSON.StringOf("companycontacts[i].mobile"))
-                    HTProgramm.Add("mobile2", ChilkatJSON.StringOf("companycontacts[i].mobile2"))
-                    HTProgramm.Add("homenum", ChilkatJSON.StringOf("companycontacts[i].homenum"))
-                    HTProgramm.Add("homenum2", ChilkatJSON.StringOf("companycontacts[i].homenum2"))
-                    HTProgramm.Add("homefax", ChilkatJSON.StringOf("companycontacts[i].homefax"))
-                    HTProgramm.Add("othernum", ChilkatJSON.StringOf("companycontacts[i].othernum"))
-                    HTProgramm.Add("zipcode", ChilkatJSON.StringOf("companycontacts[i].zipcode"))
-                    HTProgramm.Add("street", ChilkatJSON.StringOf("companycontacts[i].street"))
-                    HTProgramm.Add("city", ChilkatJSON.StringOf("companycontacts[i].city"))
-                    HTProgramm.Add("state", ChilkatJSON.StringOf("companycontacts[i].state"))
-                    HTProgramm.Add("country", ChilkatJSON.StringOf("companycontacts[i].country"))
+                    HTKontakt.Add("YID", ChilkatJSON.StringOf("companycontacts[i].id"))
+                    HTKontakt.Add("firstname", ChilkatJSON.StringOf("companycontacts[i].firstname"))
+                    HTKontakt.Add("lastname", ChilkatJSON.StringOf("companycontacts[i].lastname"))
+                    HTKontakt.Add("email", ChilkatJSON.StringOf("companycontacts[i].email"))
+                    HTKontakt.Add("company", ChilkatJSON.StringOf("companycontacts[i].company"))
+                    HTKontakt.Add("businessnum", ChilkatJSON.StringOf("companycontacts[i].businessnum"))
+                    HTKontakt.Add("businessnum2", ChilkatJSON.StringOf("companycontacts[i].businessnum2"))
+                    HTKontakt.Add("businessfax", ChilkatJSON.StringOf("companycontacts[i].businessfax"))
+                    HTKontakt.Add("mobile", ChilkatJSON.StringOf("companycontacts[i].mobile"))
+                    HTKontakt.Add("mobile2", ChilkatJSON.StringOf("companycontacts[i].mobile2"))
+                    HTKontakt.Add("homenum", ChilkatJSON.StringOf("companycontacts[i].homenum"))
+                    HTKontakt.Add("homenum2", ChilkatJSON.StringOf("companycontacts[i].homenum2"))
+                    HTKontakt.Add("homefax", ChilkatJSON.StringOf("companycontacts[i].homefax"))
+                    HTKontakt.Add("othernum", ChilkatJSON.StringOf("companycontacts[i].othernum"))
+                    HTKontakt.Add("zipcode", ChilkatJSON.StringOf("companycontacts[i].zipcode"))
+                    HTKontakt.Add("street", ChilkatJSON.StringOf("companycontacts[i].street"))
+                    HTKontakt.Add("city", ChilkatJSON.StringOf("companycontacts[i].city"))
+                    HTKontakt.Add("state", ChilkatJSON.StringOf("companycontacts[i].state"))
+                    HTKontakt.Add("country", ChilkatJSON.StringOf("companycontacts[i].country"))
                     ' Each contact is inserted on its own. The table was emptied above, so no existing
                     ' row is updated.
-                    FBSQL_UpdateOrInsert_Hash(FBSQLUorI_ENUM.INSERT, "Y_KONTAKTE", HTProgramm, "")
+                    FBSQL_UpdateOrInsert_Hash(FBSQLUorI_ENUM.INSERT, "Y_KONTAKTE", HTKontakt, "")
                     I += 1
                 End While
 
@@ -687,9 +687,8 @@ Fehler:
 
         Dim S_Fehlermeldung As String '  Rückgabe des Funktion, enthält im Fehlerfall den Fehlertext          
         Dim SB1 As New Chilkat.StringBuilder ' Stringbuilder zum empfang der HTTP Response
-        Dim HTProgramm As New Hashtable
         Dim hResponse As Chilkat.HttpResponse ' HTTP Response zum Empfang der Antwort vom Web
-        Dim YToken As String ' Token vom Yeastar
+        Dim TokenFehler As String ' Fehlertext der Tokenabfrage (leer, wenn das Token vorliegt)
         Dim Adresse As String ' Senderadresse (URL)
         Dim I_Versuchszaehler As Integer = 0
 
@@ -701,9 +700,9 @@ Fehler:
         ' leaves through Fehler at once, so an empty return means every pass succeeded.
         While True
             ' ===> PCX Login ausführen um das Token zu erhalten
-            YToken = YeastarAPI_GetToken()
-            If YToken <> "" Then
-                S_Fehlermeldung = "YeastarAPI_Contact_Query: Es konnte kein Token erkannt werden - Prüfen Sie den Zugriff." & vbNewLine & YToken
+            TokenFehler = YeastarAPI_GetToken()
+            If TokenFehler <> "" Then
+                S_Fehlermeldung = "YeastarAPI_Contact_Query: Es konnte kein Token erkannt werden - Prüfen Sie den Zugriff." & vbNewLine & TokenFehler
                 GoTo Fehler
             End If
 
