@@ -98,7 +98,7 @@ Public Class FrmAbgleich
     ''' </summary>
     Private Sub BGWBP_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BGWBP.DoWork
 
-        Dim Rekordzähler As Integer = 0
+        Dim Datensatzzähler As Integer = 0
         Dim AnzahlAnsprechpartner As Integer
         Dim BGWProgressbericht As New BGWProgress
 
@@ -157,7 +157,7 @@ Public Class FrmAbgleich
 
         While BPAnsprechpartner.Eof <> True
 
-            Rekordzähler += 1
+            Datensatzzähler += 1
 
             ' The same Hashtable serves every contact, and Add throws on a duplicate key. The
             ' worker ends with an error in two cases: two assignments whose Feldname differs only
@@ -188,7 +188,7 @@ Public Class FrmAbgleich
             BPAdressen.SetKey()
             BPAdressen.Fields.Item("AdrNr").AsString = BpADRNR
             ' When the address is missing, the contact is logged and skipped. There is no insert,
-            ' no progress report and no cancel check, but Rekordzähler has already counted it.
+            ' no progress report and no cancel check, but Datensatzzähler has already counted it.
             If BPAdressen.GotoKey() <> True Then
                 'Fehlerprotokollierung '
                 Protokoll.WriteErrorEntry("Es gibt ein Problem: Beim Ansprechpartner mit der ID: " & ID.ToString & " ist die Adressenummer: " & BpADRNR & " hinterlegt - diese existiert aber nicht. Datenbankreorganisation durchführen!")
@@ -272,8 +272,8 @@ Public Class FrmAbgleich
                     ' Fortschrittsanzeige melden
                     ' ------------------------------------------
                     BGWProgressbericht.Art = BGWProgressArt.FORTSCHRITTSANZEIGE
-                    BGWProgressbericht.Counter = Rekordzähler
-                    BGWProgressbericht.Rekordanzahl = AnzahlAnsprechpartner
+                    BGWProgressbericht.Counter = Datensatzzähler
+                    BGWProgressbericht.Datensatzanzahl = AnzahlAnsprechpartner
                     BGWProgressbericht.Labeltext = "Ansprechpartner"
                     ' The percentage argument stays 0, and the real counts travel in
                     ' BGWProgressbericht.
@@ -302,7 +302,7 @@ Public Class FrmAbgleich
         ' ------------------------------------------
         BGWProgressbericht.Art = BGWProgressArt.FORTSCHRITTSANZEIGE
         BGWProgressbericht.Counter = AnzahlAnsprechpartner
-        BGWProgressbericht.Rekordanzahl = AnzahlAnsprechpartner
+        BGWProgressbericht.Datensatzanzahl = AnzahlAnsprechpartner
         BGWProgressbericht.Labeltext = "Ansprechpartner"
         Me.BGWBP.ReportProgress(0, BGWProgressbericht)
         ' ------------------------------------------
@@ -358,7 +358,7 @@ Public Class FrmAbgleich
         ' looked up, and all four passes walk this same table.
         FBFillDataset("N_Kontakte", FBDataAdapter_NKontakte, "", Sql, "", Nothing, Nothing)
         listKontakteABGELESEN.Clear()
-        Rekordzähler = 0
+        Datensatzzähler = 0
         AnzahlKontakte = FBDataset.Tables("N_Kontakte").Rows.Count
         ' ------------------------------------------
 
@@ -374,7 +374,7 @@ Public Class FrmAbgleich
 
             ' Alle Kontakte durchgehen - wenn noch nicht gemacht, dann nach Vorgängen suchen'
             ' ------------------------------------------
-            Rekordzähler = Rekordzähler + 1
+            Datensatzzähler = Datensatzzähler + 1
 
             AktuelleAdrNr = KontaktBP.Item("BPADRNR").ToString
 
@@ -431,8 +431,8 @@ Public Class FrmAbgleich
             ' Fortschrittsmeldung
             ' ------------------------------------------
             BGWProgressbericht.Art = BGWProgressArt.FORTSCHRITTSANZEIGE
-            BGWProgressbericht.Counter = Rekordzähler
-            BGWProgressbericht.Rekordanzahl = AnzahlKontakte
+            BGWProgressbericht.Counter = Datensatzzähler
+            BGWProgressbericht.Datensatzanzahl = AnzahlKontakte
             BGWProgressbericht.Labeltext = "Vorgang"
             Me.BGWBP.ReportProgress(0, BGWProgressbericht)
             ' ------------------------------------------
@@ -450,7 +450,7 @@ Public Class FrmAbgleich
         ' ------------------------------------------
         listKontakteABGELESEN.Clear()
 
-        Rekordzähler = 0
+        Datensatzzähler = 0
         AnzahlKontakte = FBDataset.Tables("N_Kontakte").Rows.Count
 
         ' ------------------------------------------
@@ -465,7 +465,7 @@ Public Class FrmAbgleich
 
             ' Alle Kontakte durchgehen - wenn noch nicht gemacht, dann nach Vorgangarchiven suchen'
             ' ------------------------------------------
-            Rekordzähler += 1
+            Datensatzzähler += 1
 
             AktuelleAdrNr = KontaktBP.Item("BPADRNR").ToString
 
@@ -522,8 +522,8 @@ Public Class FrmAbgleich
             ' Fortschrittsmeldung
             ' ------------------------------------------
             BGWProgressbericht.Art = BGWProgressArt.FORTSCHRITTSANZEIGE
-            BGWProgressbericht.Counter = Rekordzähler
-            BGWProgressbericht.Rekordanzahl = AnzahlKontakte
+            BGWProgressbericht.Counter = Datensatzzähler
+            BGWProgressbericht.Datensatzanzahl = AnzahlKontakte
             BGWProgressbericht.Labeltext = "Vorgangarchiv"
             Me.BGWBP.ReportProgress(0, BGWProgressbericht)
             ' ------------------------------------------
@@ -540,7 +540,7 @@ Public Class FrmAbgleich
         ' Letzte Kontaktaktivitäten suchen
         ' ------------------------------------------
         listKontakteABGELESEN.Clear()
-        Rekordzähler = 0
+        Datensatzzähler = 0
         AnzahlKontakte = FBDataset.Tables("N_Kontakte").Rows.Count
         ' ------------------------------------------
 
@@ -554,7 +554,7 @@ Public Class FrmAbgleich
 
             ' Alle Kontakte durchgehen - wenn noch nicht gemacht, dann nach Kontakten suchen'
             ' ------------------------------------------
-            Rekordzähler = Rekordzähler + 1
+            Datensatzzähler = Datensatzzähler + 1
 
             AktuelleAdrNr = KontaktBP.Item("BPADRNR").ToString
 
@@ -612,8 +612,8 @@ Public Class FrmAbgleich
             ' Fortschrittsmeldung
             ' ------------------------------------------
             BGWProgressbericht.Art = BGWProgressArt.FORTSCHRITTSANZEIGE
-            BGWProgressbericht.Counter = Rekordzähler
-            BGWProgressbericht.Rekordanzahl = AnzahlKontakte
+            BGWProgressbericht.Counter = Datensatzzähler
+            BGWProgressbericht.Datensatzanzahl = AnzahlKontakte
             BGWProgressbericht.Labeltext = "Kontakte"
             Me.BGWBP.ReportProgress(0, BGWProgressbericht)
             ' ------------------------------------------
@@ -631,7 +631,7 @@ Public Class FrmAbgleich
         ' Letzte Kontaktarchivaktivitäten suchen
         ' ------------------------------------------
         listKontakteABGELESEN.Clear()
-        Rekordzähler = 0
+        Datensatzzähler = 0
 
         AnzahlKontakte = FBDataset.Tables("N_Kontakte").Rows.Count
         ' ------------------------------------------
@@ -646,7 +646,7 @@ Public Class FrmAbgleich
 
             ' Alle Kontakte durchgehen - wenn noch nicht gemacht, dann nach Kontaktarchivaktivitäten suchen'
             ' ------------------------------------------
-            Rekordzähler = Rekordzähler + 1
+            Datensatzzähler = Datensatzzähler + 1
 
             AktuelleAdrNr = KontaktBP.Item("BPADRNR").ToString
 
@@ -703,8 +703,8 @@ Public Class FrmAbgleich
             ' Fortschrittsmeldung
             ' ------------------------------------------
             BGWProgressbericht.Art = BGWProgressArt.FORTSCHRITTSANZEIGE
-            BGWProgressbericht.Counter = Rekordzähler
-            BGWProgressbericht.Rekordanzahl = AnzahlKontakte
+            BGWProgressbericht.Counter = Datensatzzähler
+            BGWProgressbericht.Datensatzanzahl = AnzahlKontakte
             BGWProgressbericht.Labeltext = "Kontaktearchiv"
             Me.BGWBP.ReportProgress(0, BGWProgressbericht)
             ' ------------------------------------------
@@ -760,7 +760,7 @@ Abbruch:
 
         ' Negative counts are replaced by 100 because ProgressBar throws when Maximum or Value is
         ' below zero.
-        If f.Rekordanzahl < 0 Then f.Rekordanzahl = 100
+        If f.Datensatzanzahl < 0 Then f.Datensatzanzahl = 100
         If f.Counter < 0 Then f.Counter = 100
 
         Select Case f.Art
@@ -768,16 +768,16 @@ Abbruch:
             Case BGWProgressArt.FORTSCHRITTSANZEIGE
                 ' Fortschrittsanzeige bei etwas das mehr als 3 Sekunden braucht
                 Me.PBarFortschritt.Minimum = 0
-                Me.PBarFortschritt.Maximum = f.Rekordanzahl
+                Me.PBarFortschritt.Maximum = f.Datensatzanzahl
                 ' Value may not exceed Maximum, so it is clamped while the label still shows the
-                ' raw numbers. Example: Counter 120 with Rekordanzahl 100 puts the bar at 100 and
+                ' raw numbers. Example: Counter 120 with Datensatzanzahl 100 puts the bar at 100 and
                 ' the label at "120 / 100".
-                If f.Counter > f.Rekordanzahl Then
-                    Me.PBarFortschritt.Value = f.Rekordanzahl
+                If f.Counter > f.Datensatzanzahl Then
+                    Me.PBarFortschritt.Value = f.Datensatzanzahl
                 Else
                     Me.PBarFortschritt.Value = f.Counter
                 End If
-                Me.LblFortschritt.Text = f.Labeltext & ": " & f.Counter.ToString & " / " & f.Rekordanzahl.ToString
+                Me.LblFortschritt.Text = f.Labeltext & ": " & f.Counter.ToString & " / " & f.Datensatzanzahl.ToString
 
             Case BGWProgressArt.MELDUNG
 
@@ -1001,7 +1001,7 @@ Fehlerpunkt:
         Dim f As BGWProgress = e.UserState
 
         ' Same guards as in the step 1 handler, for the same ProgressBar limits.
-        If f.Rekordanzahl < 0 Then f.Rekordanzahl = 100
+        If f.Datensatzanzahl < 0 Then f.Datensatzanzahl = 100
         If f.Counter < 0 Then f.Counter = 100
 
         Select Case f.Art
@@ -1009,13 +1009,13 @@ Fehlerpunkt:
             Case BGWProgressArt.FORTSCHRITTSANZEIGE
                 ' Fortschrittsanzeige bei etwas das mehr als 3 Sekunden braucht
                 Me.PBarFortschritt.Minimum = 0
-                Me.PBarFortschritt.Maximum = f.Rekordanzahl
-                If f.Counter > f.Rekordanzahl Then
-                    Me.PBarFortschritt.Value = f.Rekordanzahl
+                Me.PBarFortschritt.Maximum = f.Datensatzanzahl
+                If f.Counter > f.Datensatzanzahl Then
+                    Me.PBarFortschritt.Value = f.Datensatzanzahl
                 Else
                     Me.PBarFortschritt.Value = f.Counter
                 End If
-                Me.LblFortschritt.Text = f.Labeltext & ": " & f.Counter.ToString & " / " & f.Rekordanzahl.ToString
+                Me.LblFortschritt.Text = f.Labeltext & ": " & f.Counter.ToString & " / " & f.Datensatzanzahl.ToString
 
             Case BGWProgressArt.MELDUNG
                 Me.TxtProtokoll.Text = f.Meldung & vbCrLf & Me.TxtProtokoll.Text
@@ -1112,7 +1112,7 @@ Fehlerpunkt:
 
         ' ausgelesene Felder leeren
         ' -------------------------
-        Dim DB As YeastarAPIContacts_Struktur
+        Dim Kontakt As YeastarAPIContacts_Struktur
         Dim Sql As String
         Dim Antwort As String
         Dim Tel As String
@@ -1197,7 +1197,7 @@ Fehlerpunkt:
         BGWProgressbericht.Art = BGWProgressArt.FORTSCHRITTSANZEIGE
         BGWProgressbericht.Counter = 0
         BGWProgressbericht.Labeltext = "Kontakte werden übertragen..."
-        BGWProgressbericht.Rekordanzahl = Anzahl
+        BGWProgressbericht.Datensatzanzahl = Anzahl
         Me.BGWYS.ReportProgress(0, BGWProgressbericht)
 
         ' i counts every row read, including skipped ones, and feeds the log line and the progress
@@ -1214,79 +1214,79 @@ Fehlerpunkt:
             Tel = StringNOTDBNull(Zeile.Item("businessfax"), "").Trim
             If Tel.Length > 0 Then
                 Tel = Yeastar_Rufnummernkorrektur(Tel)
-                DB.businessfax = Tel
+                Kontakt.businessfax = Tel
             Else
-                DB.businessfax = ""
+                Kontakt.businessfax = ""
             End If
 
             Tel = StringNOTDBNull(Zeile.Item("businessnum"), "").Trim
             If Tel.Length > 0 Then
                 Tel = Yeastar_Rufnummernkorrektur(Tel)
-                DB.businessnum = Tel
+                Kontakt.businessnum = Tel
             Else
-                DB.businessnum = ""
+                Kontakt.businessnum = ""
             End If
 
 
             Tel = StringNOTDBNull(Zeile.Item("businessnum2"), "").Trim
             If Tel.Length > 0 Then
                 Tel = Yeastar_Rufnummernkorrektur(Tel)
-                DB.businessnum2 = Tel
+                Kontakt.businessnum2 = Tel
             Else
-                DB.businessnum2 = ""
+                Kontakt.businessnum2 = ""
             End If
 
 
             Tel = StringNOTDBNull(Zeile.Item("homefax"), "").Trim
             If Tel.Length > 0 Then
                 Tel = Yeastar_Rufnummernkorrektur(Tel)
-                DB.homefax = Tel
+                Kontakt.homefax = Tel
             Else
-                DB.homefax = ""
+                Kontakt.homefax = ""
             End If
 
 
             Tel = StringNOTDBNull(Zeile.Item("homenum"), "").Trim
             If Tel.Length > 0 Then
                 Tel = Yeastar_Rufnummernkorrektur(Tel)
-                DB.homenum = Tel
+                Kontakt.homenum = Tel
             Else
-                DB.homenum = ""
+                Kontakt.homenum = ""
             End If
 
 
             Tel = StringNOTDBNull(Zeile.Item("homenum2"), "").Trim
             If Tel.Length > 0 Then
                 Tel = Yeastar_Rufnummernkorrektur(Tel)
-                DB.homenum2 = Tel
+                Kontakt.homenum2 = Tel
             Else
-                DB.homenum2 = ""
+                Kontakt.homenum2 = ""
             End If
 
 
             Tel = StringNOTDBNull(Zeile.Item("mobile"), "").Trim
             If Tel.Length > 0 Then
                 Tel = Yeastar_Rufnummernkorrektur(Tel)
-                DB.mobile = Tel
+                Kontakt.mobile = Tel
             Else
-                DB.mobile = ""
+                Kontakt.mobile = ""
             End If
 
             Tel = StringNOTDBNull(Zeile.Item("mobile2"), "").Trim
             If Tel.Length > 0 Then
                 Tel = Yeastar_Rufnummernkorrektur(Tel)
-                DB.mobile2 = Tel
+                Kontakt.mobile2 = Tel
             Else
-                DB.mobile2 = ""
+                Kontakt.mobile2 = ""
             End If
 
 
             Tel = StringNOTDBNull(Zeile.Item("othernum"), "").Trim
             If Tel.Length > 0 Then
                 Tel = Yeastar_Rufnummernkorrektur(Tel)
-                DB.othernum = Tel
+                Kontakt.othernum = Tel
             Else
-                DB.othernum = ""
+                Kontakt.othernum = ""
             End If
 
 
@@ -1295,30 +1295,30 @@ Fehlerpunkt:
             ' below gets a wider set that includes @ and the dot.
             Sql = StringNOTDBNull(Zeile.Item("city"), "").Trim
             If Sql <> "" Then
-                DB.city = CheckForInvalidChars(Sql, "0123456789abcdefghijklmnopqrstuvwxyzäöüßABCDEFGHIJKLMNOPQRSTUVWXYZÖÄÜ ", Nothing)
+                Kontakt.city = CheckForInvalidChars(Sql, "0123456789abcdefghijklmnopqrstuvwxyzäöüßABCDEFGHIJKLMNOPQRSTUVWXYZÖÄÜ ", Nothing)
             Else
-                DB.city = ""
+                Kontakt.city = ""
             End If
 
             Sql = StringNOTDBNull(Zeile.Item("company"), "").Trim
             If Sql <> "" Then
-                DB.company = CheckForInvalidChars(Sql, "0123456789abcdefghijklmnopqrstuvwxyzäöüßABCDEFGHIJKLMNOPQRSTUVWXYZÖÄÜ ", Nothing)
+                Kontakt.company = CheckForInvalidChars(Sql, "0123456789abcdefghijklmnopqrstuvwxyzäöüßABCDEFGHIJKLMNOPQRSTUVWXYZÖÄÜ ", Nothing)
             Else
-                DB.company = ""
+                Kontakt.company = ""
             End If
 
             Sql = StringNOTDBNull(Zeile.Item("country"), "").Trim
             If Sql <> "" Then
-                DB.country = CheckForInvalidChars(Sql, "0123456789abcdefghijklmnopqrstuvwxyzäöüßABCDEFGHIJKLMNOPQRSTUVWXYZÖÄÜ ", Nothing)
+                Kontakt.country = CheckForInvalidChars(Sql, "0123456789abcdefghijklmnopqrstuvwxyzäöüßABCDEFGHIJKLMNOPQRSTUVWXYZÖÄÜ ", Nothing)
             Else
-                DB.country = ""
+                Kontakt.country = ""
             End If
 
             Sql = StringNOTDBNull(Zeile.Item("email"), "").Trim
             If Sql <> "" Then
-                DB.email = CheckForInvalidChars(Sql, "0123456789abcdefghijklmnopqrstuvwxyzäöüßABCDEFGHIJKLMNOPQRSTUVWXYZÖÄÜ@.-! #$%&'*+-/=? ^_`{|}~", Nothing)
+                Kontakt.email = CheckForInvalidChars(Sql, "0123456789abcdefghijklmnopqrstuvwxyzäöüßABCDEFGHIJKLMNOPQRSTUVWXYZÖÄÜ@.-! #$%&'*+-/=? ^_`{|}~", Nothing)
             Else
-                DB.email = ""
+                Kontakt.email = ""
             End If
 
             ' An empty first name is replaced by a placeholder, so the contact always has a name.
@@ -1329,7 +1329,7 @@ Fehlerpunkt:
             Else
                 Sql = CheckForInvalidChars(Sql, "0123456789abcdefghijklmnopqrstuvwxyzäöüßABCDEFGHIJKLMNOPQRSTUVWXYZÖÄÜ ", Nothing)
             End If
-            DB.firstname = Sql
+            Kontakt.firstname = Sql
 
             ' Same rule for the last name, with its own placeholder.
             Sql = StringNOTDBNull(Zeile.Item("lastname"), "").Trim
@@ -1338,41 +1338,41 @@ Fehlerpunkt:
             Else
                 Sql = CheckForInvalidChars(Sql, "0123456789abcdefghijklmnopqrstuvwxyzäöüßABCDEFGHIJKLMNOPQRSTUVWXYZÖÄÜ ", Nothing)
             End If
-            DB.lastname = Sql
+            Kontakt.lastname = Sql
 
             Sql = StringNOTDBNull(Zeile.Item("state"), "").Trim
             If Sql <> "" Then
-                DB.state = CheckForInvalidChars(Sql, "0123456789abcdefghijklmnopqrstuvwxyzäöüßABCDEFGHIJKLMNOPQRSTUVWXYZÖÄÜ ", Nothing)
+                Kontakt.state = CheckForInvalidChars(Sql, "0123456789abcdefghijklmnopqrstuvwxyzäöüßABCDEFGHIJKLMNOPQRSTUVWXYZÖÄÜ ", Nothing)
             Else
-                DB.state = ""
+                Kontakt.state = ""
             End If
 
             Sql = StringNOTDBNull(Zeile.Item("street"), "").Trim
             If Sql <> "" Then
-                DB.street = CheckForInvalidChars(Sql, "0123456789abcdefghijklmnopqrstuvwxyzäöüßABCDEFGHIJKLMNOPQRSTUVWXYZÖÄÜ ", Nothing)
+                Kontakt.street = CheckForInvalidChars(Sql, "0123456789abcdefghijklmnopqrstuvwxyzäöüßABCDEFGHIJKLMNOPQRSTUVWXYZÖÄÜ ", Nothing)
             Else
-                DB.street = ""
+                Kontakt.street = ""
             End If
 
             Sql = StringNOTDBNull(Zeile.Item("zipcode"), "").Trim
             If Sql <> "" Then
-                DB.zipcode = CheckForInvalidChars(Sql, "0123456789abcdefghijklmnopqrstuvwxyzäöüßABCDEFGHIJKLMNOPQRSTUVWXYZÖÄÜ ", Nothing)
+                Kontakt.zipcode = CheckForInvalidChars(Sql, "0123456789abcdefghijklmnopqrstuvwxyzäöüßABCDEFGHIJKLMNOPQRSTUVWXYZÖÄÜ ", Nothing)
             Else
-                DB.zipcode = ""
+                Kontakt.zipcode = ""
             End If
 
             ' This checks the numbers as they stand after trimming and correction. Skipped rows
             ' are logged, still count in i and move the progress bar, but are not uploaded.
-            If DB.businessnum = "" And DB.businessnum2 = "" And DB.mobile = "" And DB.mobile2 = "" And DB.homenum = "" And DB.homenum2 = "" And DB.businessfax = "" And DB.homefax = "" And DB.othernum = "" Then
+            If Kontakt.businessnum = "" And Kontakt.businessnum2 = "" And Kontakt.mobile = "" And Kontakt.mobile2 = "" And Kontakt.homenum = "" And Kontakt.homenum2 = "" And Kontakt.businessfax = "" And Kontakt.homefax = "" And Kontakt.othernum = "" Then
                 Meldung = "Keine einzige Rufnummer ist bei diesem Kontakt hinterlegt - dieser Kontakt wird übersprungen." & vbCrLf
-                Meldung = Meldung & DB.firstname & " - " & DB.lastname
+                Meldung = Meldung & Kontakt.firstname & " - " & Kontakt.lastname
                 Protokoll.WriteEntry(Meldung, 999)
                 GoTo Fortschritt
             End If
 
             ' Eine vollständige Adresse weitergeben'
             ' --------------------
-            Antwort = YeastarAPI_Contact_Add(DB)
+            Antwort = YeastarAPI_Contact_Add(Kontakt)
 
             If Antwort <> "" Then
                 ' Meldung im Protokoll schreiben'
@@ -1394,7 +1394,7 @@ Fortschritt:
             BGWProgressbericht.Art = BGWProgressArt.FORTSCHRITTSANZEIGE
             BGWProgressbericht.Counter = i
             BGWProgressbericht.Labeltext = "Kontakte werden übertragen:"
-            BGWProgressbericht.Rekordanzahl = Anzahl
+            BGWProgressbericht.Datensatzanzahl = Anzahl
             Me.BGWYS.ReportProgress(0, BGWProgressbericht)
 
             ' Prüfung ob abgebrochen wurde
@@ -1413,7 +1413,7 @@ Fortschritt:
         BGWProgressbericht.Art = BGWProgressArt.FORTSCHRITTSANZEIGE
         BGWProgressbericht.Counter = Anzahl
         BGWProgressbericht.Labeltext = "Kontakte wurden übertragen:"
-        BGWProgressbericht.Rekordanzahl = Anzahl
+        BGWProgressbericht.Datensatzanzahl = Anzahl
         Me.BGWYS.ReportProgress(0, BGWProgressbericht)
 
 ' The early Exit Sub paths above skip this label and keep their own result and cursor.
@@ -1434,14 +1434,14 @@ Ende:
     Sub StatistikFüllen()
 
         Dim DtLtz As Date
-        Dim Rekordzahl As Integer
+        Dim Datensatzanzahl As Integer
 
         ' Datumsdaten ausgeben
         ' ------------------------------------------
         DtLtz = FBGetProgrammParameter("BPLTZDATUM", FBProgramParameterType.DATE, "APPPARAMETER", Nothing)
-        Rekordzahl = FBGetRecordcount("N_KONTAKTE", "", Nothing)
+        Datensatzanzahl = FBGetRecordcount("N_KONTAKTE", "", Nothing)
 
-        Meldung = "In der aktuellen Zwischentabelle sind " & Rekordzahl.ToString & " Ansprechpartnerdatensätze - die Tabelle wurde zuletzt am " & DtLtz.ToString & " eingelesen"
+        Meldung = "In der aktuellen Zwischentabelle sind " & Datensatzanzahl.ToString & " Ansprechpartnerdatensätze - die Tabelle wurde zuletzt am " & DtLtz.ToString & " eingelesen"
         Me.LblSchritt1Statistik.Text = Meldung
 
         ' Datumsdaten ausgeben

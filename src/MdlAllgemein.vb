@@ -229,7 +229,7 @@ Module MdlAllgemein
     Public Structure BGWProgress
         Public Art As BGWProgressArt
         Public Counter As Integer
-        Public Rekordanzahl As Integer
+        Public Datensatzanzahl As Integer
         Public Labeltext As String
         Public Meldung As String
     End Structure
