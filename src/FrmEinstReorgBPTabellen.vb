@@ -209,8 +209,7 @@ Public Class FrmEinstReorgBPTabellen
         End If
 
         ' An active range on BPArtikel is cancelled, so the loop walks every article in Nr order.
-        Dim Stornierbar As Boolean = BPArtikel.IsRanged()
-        If Stornierbar Then
+        If BPArtikel.IsRanged() Then
             BPArtikel.CancelRange()
         End If
         BPArtikel.Indices.Item("Nr").Select()

@@ -19,19 +19,13 @@ Public Class FrmEinstReorgFBSql
     Private Tabname As String
 
     Private Sub CmdcsvOrdnerÖffnen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdcsvOrdnerÖffnen.Click
-        Dim proc As New System.Diagnostics.ProcessStartInfo()
-
         If System.IO.Directory.Exists(txtSQL_FBCSVExportOrdner.Text) = False Then
             System.Windows.Forms.MessageBox.Show("Das Verzeichnis existiert nicht.")
             Exit Sub
         End If
 
-        ' A folder path given as FileName opens it in Explorer through the shell.
-        proc.FileName = txtSQL_FBCSVExportOrdner.Text
-        proc.WindowStyle = ProcessWindowStyle.Normal
-
-
-        Standardprogramm_Starten(proc.FileName)
+        ' A folder path opens the folder in the file manager.
+        Standardprogramm_Starten(txtSQL_FBCSVExportOrdner.Text)
     End Sub
 
     Private Sub FrmEinstReorgFBSql_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
@@ -201,7 +195,7 @@ Public Class FrmEinstReorgFBSql
     Private Sub Cmdausführen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmdausführen.Click
         Dim SQLStatement As String
         Dim Recordcount As Integer
-        Dim NewColumnName As String, FName As String
+        Dim FType As String, FName As String
         Dim FWidth As Integer
 
         If txtSQLQuery.Text.Trim <> "" Then
@@ -252,13 +246,13 @@ Public Class FrmEinstReorgFBSql
                 ' with MaxLength 40 becomes "NAME(String 40)" and ID as Int32 becomes "ID(Int32)".
                 ' Later readers of this table, such as the CSV export, see these names.
                 For Each dscol As DataColumn In FBDataset.Tables(Tabname).Columns
-                    NewColumnName = dscol.DataType.ToString
-                    NewColumnName = Replace(NewColumnName, "System.", "")
+                    FType = dscol.DataType.ToString
+                    FType = Replace(FType, "System.", "")
                     FWidth = dscol.MaxLength
 
                     FName = dscol.ColumnName & "("
-                    FName = FName & NewColumnName
-                    If NewColumnName.ToLower = "string" Then
+                    FName = FName & FType
+                    If FType.ToLower = "string" Then
                         FName = FName & " " & FWidth.ToString()
                     End If
                     FName = FName & ")"

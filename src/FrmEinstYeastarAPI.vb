@@ -158,13 +158,10 @@ Public Class FrmEinstYeastarAPI
         TxtCDRStatistikZieldateiname.BackColor = Color.LightGreen
 
         'Ordner öffnen
-        Dim psi As New ProcessStartInfo
         Try
             ' Opens the folder containing the CSV; the export has already succeeded, so errors
             ' here are ignored.
-            psi.FileName = IO.Path.GetDirectoryName(TxtCDRStatistikZieldateiname.Text)
-            psi.WindowStyle = ProcessWindowStyle.Normal
-            Standardprogramm_Starten(psi.FileName)
+            Standardprogramm_Starten(IO.Path.GetDirectoryName(TxtCDRStatistikZieldateiname.Text))
         Catch ex As Exception
 
         End Try

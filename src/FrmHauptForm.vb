@@ -437,13 +437,10 @@ Public Class FrmHauptForm
     End Sub
 
     Private Sub ToolStripMenuItemLizenzordnerÖffnen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemLizenzordnerÖffnen.Click
-        Dim Docpath As New ProcessStartInfo
         Try
             ' Errors while opening the license folder, for example when it does not exist, are
             ' ignored.
-            Docpath.FileName = CommonAppDataFolder & "\Lizenz"
-            Docpath.WindowStyle = ProcessWindowStyle.Normal
-            Standardprogramm_Starten(Docpath.FileName)
+            Standardprogramm_Starten(CommonAppDataFolder & "\Lizenz")
         Catch ex As Exception
 
         End Try

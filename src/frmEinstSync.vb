@@ -45,7 +45,7 @@ Public Class FrmEinstSync
 
     Private Sub FrmEinstSync_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Dim ASP_Aufrufname As String
-        Dim Layout_Name As String
+        Dim Layout_Gespeichert As String
         Dim Fehlermeldung As String
         Dim Zeile As Integer
         Dim sString As String
@@ -78,7 +78,7 @@ Public Class FrmEinstSync
         Select Case EinstFormName
             Case EinstFormluarAufrufName.KONTAKTE
                 Protokoll.WriteEntry("Modul: Einstellungen->Kontakte Upload wurde aufgerufen", 999)
-                Layout_Name = FBGetProgrammParameter("LAYOUT_KONTAKTE_UPLOAD", FBProgramParameterType.STRING, "APPPARAMETER", Nothing)
+                Layout_Gespeichert = FBGetProgrammParameter("LAYOUT_KONTAKTE_UPLOAD", FBProgramParameterType.STRING, "APPPARAMETER", Nothing)
 
                 ASP_Aufrufname = StringNOTDBNull(FBGetProgrammParameter("BPVORSCHAUDEMOASPNR", FBProgramParameterType.STRING, "APPPARAMETER", Nothing), "").Trim
 
@@ -177,7 +177,7 @@ Public Class FrmEinstSync
         Layout &= "Text:POSSIBLEVALUES@@@Width:0@@@BandVerticalIndex:0@@@BandHorizontalIndex:0@@@Expanded:True@@@IsSorted:False@@@LastSortState:Descending@@@BandName:@@@Visible:False" & vbCrLf
 
         ' A layout stored on closing replaces the default.
-        If StringNOTDBNull(Layout_Name, "").Trim <> "" Then Layout = Layout_Name
+        If StringNOTDBNull(Layout_Gespeichert, "").Trim <> "" Then Layout = Layout_Gespeichert
         LightGrid_LoadColumnLayoutOrder(DGVFelder, Layout)
 
         Formular_CheckGesperrt()
@@ -680,7 +680,6 @@ Fehler:
 
         Dim bPflichtfeldInitial = True
 
-        Dim sFehlerrückgabe(2) As String
         ' Saves the previous row while LblID and the edit controls still hold its values. It must
         ' run before any of them is overwritten below. It is skipped during the check of all rows,
         ' where nothing has been edited.
@@ -713,14 +712,14 @@ Fehler:
         TxtFeldzuweisung.Text = StringNOTDBNull(DGVFelder.Rows(Zelle.Cell.Row.Index).Cells(HashSpaltenindex("FELDZUWEISUNG")).Text, "")
 
         Dim sMeldung As String
-        Dim iu_or_d As Integer
+        Dim iFeldlänge As Integer
         ' Shown only when greater than 0. For example, field X of type T, length 50 with
         ' description D gives "X - T(50) : D".
-        iu_or_d = IntegerNotDBNull(DGVFelder.Rows(Zelle.Cell.Row.Index).Cells(HashSpaltenindex("FELDLAENGE")).Text, 0)
+        iFeldlänge = IntegerNotDBNull(DGVFelder.Rows(Zelle.Cell.Row.Index).Cells(HashSpaltenindex("FELDLAENGE")).Text, 0)
 
         sMeldung = LblFeldname.Text & " - " & LblFeldTyp.Text
-        If iu_or_d > 0 Then
-            sMeldung = sMeldung & "(" & iu_or_d.ToString & ")"
+        If iFeldlänge > 0 Then
+            sMeldung = sMeldung & "(" & iFeldlänge.ToString & ")"
         End If
         sMeldung = sMeldung & " : " & LblFeldbeschreibung.Text
 
