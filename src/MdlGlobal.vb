@@ -89,12 +89,12 @@ Friend Module MdlGlobal
     '*************** Verlaufsformular ***************
 
     '**********************************************
-    '* Tabellenwert für die Blue Prism Parameter
+    '* Tabellenwert für die büro+ Parameter
     '**********************************************
     Public Const FBDataAdapter_BPParameter As Integer = 5
 
     '**********************************************
-    '* Blue Prism Felder:    Anfrage-Buttons
+    '* büro+ Felder:         Anfrage-Buttons
     '**********************************************
     Public Const FBDataAdapter_BPFelder As Integer = 10
     ''' <summary>

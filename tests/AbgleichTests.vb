@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 3: Abgleichen (FrmAbgleich) mit dem Beispielmandanten (stubs/BpNT/Mandant.xml) und dem
+''' Abgleichen (FrmAbgleich) mit dem Beispielmandanten (stubs/BpNT/Mandant.xml) und dem
 ''' Stand-in der Telefonanlage. Die Lizenzprüfung bleibt bestehen: die Tests öffnen das Formular
 ''' so, wie FrmHauptForm es nach der Prüfung tut.
 ''' </summary>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 4: büro+ Anmeldung (FrmLogin, mdlBPNext), die Seite "büro+ Tabellen" mit Feldern,
+''' büro+ Anmeldung (FrmLogin, mdlBPNext), die Seite "büro+ Tabellen" mit Feldern,
 ''' Indizes und Satznavigation, die Prüfung der Artikel-Ausprägungen und "HTML in RTF".
 ''' </summary>
 <TestFixture>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 2a und 2f: das Einstellungsfenster mit der Seite Yeastar API gegen den Stand-in der
+''' Das Einstellungsfenster mit der Seite Yeastar API gegen den Stand-in der
 ''' Telefonanlage (Felder, Kennwort, Test der Verbindung, CDR Statistik, Adresse im Browser,
 ''' Statusleiste) und sein Menü "?".
 ''' </summary>

@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Issue 7 (Job 2d und 2e): die Freischaltung des Herstellers (Doppelklick auf das Logo,
+''' Die Freischaltung des Herstellers (Doppelklick auf das Logo,
 ''' FrmPasswordInputBox: jedes Kennwort wird abgewiesen), die Seite "FB DBView" (FrmEinstReorgFBSql)
 ''' auf der echten Datenbank mit einer eigenen Übungstabelle und die Seite "büro+ Felder". FB DBView
 ''' öffnen die Tests so, wie FrmEinstAllgemein.CmdFBDBView_Click es nach der Freischaltung tut.

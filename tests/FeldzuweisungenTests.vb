@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports FirebirdSql.Data.FirebirdClient
 
 ''' <summary>
-''' Job 2b: die Seite Feldzuweisungen (Einstellungen -> "Feldzuweisungen", FrmEinstSync) mit den
+''' Die Seite Feldzuweisungen (Einstellungen -> "Feldzuweisungen", FrmEinstSync) mit den
 ''' Mustern des büro+ Stand-ins; dazu die Regeln von LL19, auf die sich der Abgleich stützt.
 ''' Jeder Test stellt die Formeln und Parameter wieder her, die er ändert (der Abgleich braucht
 ''' die Vorgabeformeln).

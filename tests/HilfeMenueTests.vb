@@ -4,7 +4,7 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' Job 5: das Menü "?" – Info, Prüfung auf neue Version, ChangeLog, Anregungen per Mail,
+''' Das Menü "?" – Info, Prüfung auf neue Version, ChangeLog, Anregungen per Mail,
 ''' Fernwartung, Hilfedatei, Protokoll- und Lizenzordner, Link der Statusleiste.
 ''' </summary>
 <TestFixture>

@@ -1,7 +1,7 @@
 Imports System.Threading
 
 ''' <summary>
-''' Job 1 und 4: Start über Splash und Login ins Hauptfenster, Datenbank-Update, Statusleiste,
+''' Start über Splash und Login ins Hauptfenster, Datenbank-Update, Statusleiste,
 ''' AutoLogon-Schalter, Lizenzsperre des Abgleichs. Läuft als erste Klasse: ihr Start ist der erste des
 ''' Testlaufs, noch ohne eingerichtete Telefonanlage.
 ''' </summary>
