@@ -1416,8 +1416,6 @@ Fortschritt:
         BGWProgressbericht.Datensatzanzahl = Anzahl
         Me.BGWYS.ReportProgress(0, BGWProgressbericht)
 
-' The early Exit Sub paths above skip this label and keep their own result and cursor.
-Ende:
         ' Return-Wert definieren
         ' --------------------
         e.Result = 100          ' Alles OK

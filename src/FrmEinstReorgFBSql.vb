@@ -426,7 +426,7 @@ Public Class FrmEinstReorgFBSql
 
     Private Sub DGVFBSQL_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DGVFBSQL.MouseWheel
         Dim actualLine As Integer
-        Dim fromLine As Integer = 0
+        Dim targetLine As Integer = 0
         If DGVFBSQL.Rows.Count = 0 Then
             Exit Sub
         End If
@@ -447,7 +447,7 @@ Public Class FrmEinstReorgFBSql
                 Exit Sub
             End If
 
-            fromLine = actualLine + 1
+            targetLine = actualLine + 1
 
         ElseIf e.Delta > 0 Then
 
@@ -455,12 +455,12 @@ Public Class FrmEinstReorgFBSql
                 Exit Sub
             End If
 
-            fromLine = actualLine - 1
+            targetLine = actualLine - 1
 
         End If
 
-        DGVFBSQL.ScrollToRow(fromLine)
-        DGVFBSQL.CurrentRow = DGVFBSQL.Rows(fromLine)
+        DGVFBSQL.ScrollToRow(targetLine)
+        DGVFBSQL.CurrentRow = DGVFBSQL.Rows(targetLine)
 
 
     End Sub

@@ -24,14 +24,14 @@ Public Class FrmEinstSync
 
         LupenFeldercheck = False
 
-        Dim Layout_Append As String = LightGrid_SaveColumnLayoutOrder(DGVFelder)
+        Dim Layout_Aktuell As String = LightGrid_SaveColumnLayoutOrder(DGVFelder)
 
         ' Layout, sample number and the current field's mapping are stored only when the preview
         ' box holds text.
         If ComboVorschauDemoNr.Text.Trim <> "" Then
             Select Case EinstFormName
                 Case EinstFormluarAufrufName.KONTAKTE
-                    FBSetProgrammParameter("LAYOUT_KONTAKTE_UPLOAD", FBProgramParameterType.STRING, Layout_Append, "APPPARAMETER", Nothing)
+                    FBSetProgrammParameter("LAYOUT_KONTAKTE_UPLOAD", FBProgramParameterType.STRING, Layout_Aktuell, "APPPARAMETER", Nothing)
                     FBSetProgrammParameter("BPVORSCHAUDEMOASPNR", FBProgramParameterType.STRING, ComboVorschauDemoNr.Text, "APPPARAMETER", Nothing)
             End Select
 
@@ -48,12 +48,12 @@ Public Class FrmEinstSync
         Dim Layout_Gespeichert As String
         Dim Fehlermeldung As String
         Dim Zeile As Integer
-        Dim sString As String
+        Dim sEintrag As String
         Dim i As Integer
         Dim Count_AllData As Integer
         Dim arrAllData As Object = New Object
         Dim arrDaten As Array
-        Dim myObject As Object()
+        Dim arrFelder As Object()
 
 
         GetAlleFormularControls(Me)
@@ -136,11 +136,11 @@ Public Class FrmEinstSync
             Case EinstFormluarAufrufName.KONTAKTE
                 arrDaten = CType(arrAllData, Array)
                 For Zeile = 0 To Count_AllData - 1
-                    myObject = CType(arrDaten.GetValue(Zeile), Object())
+                    arrFelder = CType(arrDaten.GetValue(Zeile), Object())
                     ' AnsNr (index 2) is left out. The text before " - " must stay the bare ID,
                     ' because ComboVorschauDemoNr_Textchange cuts it out there.
-                    sString = StringNOTDBNull(myObject(0).ToString, "") & " - " & StringNOTDBNull(myObject(1).ToString, "") & ":" & StringNOTDBNull(myObject(3).ToString, "") & " " & StringNOTDBNull(myObject(4).ToString, "")
-                    ComboVorschauDemoNr.Items.Add(sString)
+                    sEintrag = StringNOTDBNull(arrFelder(0).ToString, "") & " - " & StringNOTDBNull(arrFelder(1).ToString, "") & ":" & StringNOTDBNull(arrFelder(3).ToString, "") & " " & StringNOTDBNull(arrFelder(4).ToString, "")
+                    ComboVorschauDemoNr.Items.Add(sEintrag)
                 Next
 
         End Select
